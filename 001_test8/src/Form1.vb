@@ -477,8 +477,8 @@ L3:
                     For i = LineData(DML, 0) To DMPt Step -1
                         Line(DML, i + 1) = Line(DML, i)
                     Next
-                    Line(DML, DMPt).X = e.X
-                    Line(DML, DMPt).Y = e.Y
+                    Line(DML, DMPt).X = e.X / S
+                    Line(DML, DMPt).Y = e.Y / S
                     CPtofN = 0
                     DrawFlag = 8
                     ReDraw()
@@ -503,8 +503,8 @@ L4:
                         DrawFlag = 12
                     End If
                 ElseIf DrawFlag = 12 Then
-                    Line(DML, DMPt).X = e.X
-                    Line(DML, DMPt).Y = e.Y
+                    Line(DML, DMPt).X = e.X / S
+                    Line(DML, DMPt).Y = e.Y / S
                     FreeSelect()
                     DrawFlag = 11
                 End If
@@ -537,7 +537,7 @@ L4:
             '点削除
             If e.Button = System.Windows.Forms.MouseButtons.Left Then
                 If DrawFlag = 15 Then   '削除したい点を選択中
-                    DistanceCalculation(e.X / S, e.Y / S)    ''三平方の定理
+                    DistanceCalculation(e.X, e.Y)    ''三平方の定理
                     If DisMin <= 80 And LineData(DML, 1) = 1 Then
 
                         ' A polyline keeps at least three points, so one with three or fewer
@@ -578,7 +578,7 @@ L5:
             '他の点の向きは考えなくていい
             If e.Button = System.Windows.Forms.MouseButtons.Left Then
                 If DrawFlag = 16 Then
-                    DistanceCalculation(e.X / S, e.Y / S)    ''三平方の定理
+                    DistanceCalculation(e.X, e.Y)    ''三平方の定理
                     If DisMin < 80 Then
                         DML1 = DML
                         DMPt1 = DMPt
@@ -588,7 +588,7 @@ L5:
                         ReDraw()
                     End If
                 ElseIf DrawFlag = 17 Then
-                    DistanceCalculation(e.X / S, e.Y / S)    ''三平方の定理
+                    DistanceCalculation(e.X, e.Y)    ''三平方の定理
                     ' The second point must be on another shape, or on the same shape at least
                     ' three indices away. For point 4 that allows only 1, or 7 onward. The first
                     ' point then takes the second's coordinates, and 結合 needs exactly such equal
@@ -606,7 +606,7 @@ L5:
             '線分割＊＊＊重要＊＊＊
             If e.Button = System.Windows.Forms.MouseButtons.Left Then
                 If DrawFlag = 18 Then    '側面選択中ON
-                    DistanceCalculation(e.X / S, e.Y / S)    ''三平方の定理
+                    DistanceCalculation(e.X, e.Y)    ''三平方の定理
                     ' A split needs DMPt at 3 or more and at least two points after it, so each
                     ' part keeps at least three points. Example: with 6 points only 3 and 4
                     ' qualify.
@@ -649,7 +649,7 @@ L5:
             '結合＊＊＊重要＊＊＊
             If e.Button = System.Windows.Forms.MouseButtons.Left Then
                 If DrawFlag = 19 Then
-                    DistanceCalculation(e.X / S, e.Y / S)    ''三平方の定理
+                    DistanceCalculation(e.X, e.Y)    ''三平方の定理
                     If DisMin > 80 Or LineData(DML, 1) <> 1 Then
                         GoTo L6
                     End If
@@ -658,7 +658,7 @@ L5:
                     ReDraw()
                     DrawFlag = 20
                 ElseIf DrawFlag = 20 Then
-                    DistanceCalculation(e.X / S, e.Y / S)    ''三平方の定理
+                    DistanceCalculation(e.X, e.Y)    ''三平方の定理
                     If DisMin > 80 Or LineData(DML, 1) <> 1 Then
                         GoTo L6
                     End If
@@ -755,7 +755,7 @@ L6:
             '領域作成
             If e.Button = System.Windows.Forms.MouseButtons.Left Then
                 If DrawFlag = 21 Then
-                    DistanceCalculation(e.X / S, e.Y / S) ''三平方の定理
+                    DistanceCalculation(e.X, e.Y) ''三平方の定理
                     If DisMin > 80 Then
                         GoTo L7
                     End If
@@ -790,7 +790,7 @@ L7:
             '線領域クリック
             If e.Button = System.Windows.Forms.MouseButtons.Left Then
                 If DrawFlag = 23 Then
-                    DistanceCalculation(e.X / S, e.Y / S) ''三平方の定理
+                    DistanceCalculation(e.X, e.Y) ''三平方の定理
                     If DisMin > 80 Then
                         GoTo L8
                     End If
@@ -808,7 +808,7 @@ L7:
             '円領域クリック
             If e.Button = System.Windows.Forms.MouseButtons.Left Then
                 If DrawFlag = 25 Then
-                    DistanceCalculation(e.X / S, e.Y / S) ''三平方の定理
+                    DistanceCalculation(e.X, e.Y) ''三平方の定理
                     If DisMin > 80 Then
                         GoTo L8
                     End If
@@ -844,8 +844,8 @@ L8:
 
         Dim u As Icon
         Dim v As Icon
-        v = New Icon("C:\BlueBall.ico")
-        u = New Icon("C:\Blue2Ball.ico")
+        v = New Icon(Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "BlueBall.ico"))
+        u = New Icon(Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "Blue2Ball.ico"))
 
         ''オリジナルサイズより大きいものでも対応''
         g1.ScaleTransform(S, S)
@@ -1023,16 +1023,14 @@ L8:
 
 
                 Case 0
-                    AreaData(A1, 1) = 3
-                Case 1
                     AreaData(A1, 1) = 1
-                Case 2
+                Case 1
                     AreaData(A1, 1) = 2
-                Case 3
+                Case 2
                     AreaData(A1, 1) = 3
-                Case 4
+                Case 3
                     AreaData(A1, 1) = 5
-                Case 5
+                Case 4
                     AreaData(A1, 1) = 10
             End Select
         End If
@@ -1041,16 +1039,14 @@ L8:
 
 
                 Case 0
-                    AreaData(A1, 1) = 10
-                Case 1
                     AreaData(A1, 1) = 5
-                Case 2
+                Case 1
                     AreaData(A1, 1) = 10
-                Case 3
+                Case 2
                     AreaData(A1, 1) = 15
-                Case 4
+                Case 3
                     AreaData(A1, 1) = 20
-                Case 5
+                Case 4
                     AreaData(A1, 1) = 25
             End Select
         End If
@@ -1155,12 +1151,12 @@ L8:
     Private Sub 作成削除_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 作成削除.Click
         ' Mode buttons act only at DrawFlag 0, so no operation is left half done across tabs.
         If DrawFlag = 0 And Mood <> 0 Then       ''編集中は押せないようにする
+            Mood = 0
             TabControl1.SelectTab(図編集Tab)
             TabControl1.SelectTab(作成Tab)
             作成削除.BackColor = Color.DarkGray
             図編集.BackColor = Color.Transparent
             領域編集.BackColor = Color.Transparent
-            Mood = 0
         End If
     End Sub
 
@@ -1168,23 +1164,23 @@ L8:
     Private Sub 図編集_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 図編集.Click
 
         If DrawFlag = 0 And Mood <> 1 Then       ''編集中は押せないようにする
+            Mood = 1
             TabControl1.SelectTab(作成Tab)
             TabControl1.SelectTab(図編集Tab)
             作成削除.BackColor = Color.Transparent
             図編集.BackColor = Color.DarkGray
             領域編集.BackColor = Color.Transparent
-            Mood = 1
         End If
     End Sub
 
     Private Sub 領域編集_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 領域編集.Click
         If DrawFlag = 0 And Mood <> 2 Then       ''編集中は押せないようにする
+            Mood = 2
             TabControl1.SelectTab(図編集Tab)
             TabControl1.SelectTab(領域編集Tab)
             作成削除.BackColor = Color.Transparent
             図編集.BackColor = Color.Transparent
             領域編集.BackColor = Color.DarkGray
-            Mood = 2
         End If
         CBContents()
     End Sub
@@ -1920,12 +1916,12 @@ L8:
                 AreaData(A, 0) = 2
                 AreaData(A, 1) = SofN
                 For i = 0 To SofN
-                    If Area(A, i, 1) = 0 Then
+                    If Area(A, i, 1) = -1 Then
                         For j = 1 To LineData(Area(A, i, 0), 0)
                             If Pos <> Line(Area(A, i, 0), j) Then
                                 Position.X += Line(Area(A, i, 0), j).X
                                 Position.Y += Line(Area(A, i, 0), j).Y
-                                Pos = Line(AreaData(i, 0), j)
+                                Pos = Line(Area(A, i, 0), j)
                                 k = k + 1
                             End If
                         Next
@@ -1936,7 +1932,7 @@ L8:
                             If Pos <> Line(Area(A, i, 0), j) Then
                                 Position.X += Line(Area(A, i, 0), j).X
                                 Position.Y += Line(Area(A, i, 0), j).Y
-                                Pos = Line(AreaData(i, 0), j)
+                                Pos = Line(Area(A, i, 0), j)
                                 k = k + 1
                             End If
 
@@ -2201,15 +2197,15 @@ L8:
             Label4.Text = "半径"
             Select Case AreaData(SA, 1)
                 Case 5
-                    幅選択.SelectedIndex = 1
+                    幅選択.SelectedIndex = 0
                 Case 10
-                    幅選択.SelectedIndex = 2
+                    幅選択.SelectedIndex = 1
                 Case 15
-                    幅選択.SelectedIndex = 3
+                    幅選択.SelectedIndex = 2
                 Case 20
-                    幅選択.SelectedIndex = 4
+                    幅選択.SelectedIndex = 3
                 Case 25
-                    幅選択.SelectedIndex = 5
+                    幅選択.SelectedIndex = 4
             End Select
             ' The region's shapes are flagged so ReDraw shows them red.
             LineData(Area(SA, 1, 0), 4) = 1
@@ -2224,17 +2220,17 @@ L8:
                 .Items.Add(" １０ ")
             End With
             Label4.Text = "幅"
-            Select Case AreaData(SA, 0)
+            Select Case AreaData(SA, 1)
                 Case 1
-                    幅選択.SelectedIndex = 1
+                    幅選択.SelectedIndex = 0
                 Case 2
-                    幅選択.SelectedIndex = 2
+                    幅選択.SelectedIndex = 1
                 Case 3
-                    幅選択.SelectedIndex = 3
+                    幅選択.SelectedIndex = 2
                 Case 5
-                    幅選択.SelectedIndex = 4
+                    幅選択.SelectedIndex = 3
                 Case 10
-                    幅選択.SelectedIndex = 5
+                    幅選択.SelectedIndex = 4
             End Select
             LineData(Area(SA, 1, 0), 4) = 1
         ElseIf AreaData(SA, 0) = 2 Then
