@@ -3,6 +3,8 @@ Imports System.IO
 Imports System.Reflection
 Imports System.Runtime.ExceptionServices
 
+<Assembly: Apartment(Threading.ApartmentState.STA)>
+
 ''' <summary>
 ''' Drives a program's Form1 as its own events do: private handlers and fields by reflection, and
 ''' modal message boxes and file dialogs answered from a timer while they are open.
@@ -110,3 +112,14 @@ Public Module Harness
         Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & extension)
     End Function
 End Module
+
+''' <summary>Closes every form a test opened and stops its dialog timers.</summary>
+Public MustInherit Class FormTests
+    <TearDown>
+    Public Sub CloseForms()
+        StopTimers()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            f.Dispose()
+        Next
+    End Sub
+End Class

@@ -1,12 +1,5 @@
-<TestFixture, Apartment(Threading.ApartmentState.STA)>
 Public Class StartTests
-    <TearDown>
-    Public Sub CloseForms()
-        StopTimers()
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            f.Dispose()
-        Next
-    End Sub
+    Inherits FormTests
 
     <Test>
     Public Sub Test8ShowsWithLineKinds()
