@@ -1986,7 +1986,7 @@ lab2:           Next j
         Next i
         i = 1
         judge = 0
-        Do While judge <> 1
+        Do While judge <> 1 And i < arc
             If arc_hp(i) = 0 Then
                 i = i + 1
             Else
