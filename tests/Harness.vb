@@ -43,10 +43,6 @@ Public Module Harness
         Return f.GetType().GetProperty(name, Flags).GetValue(f)
     End Function
 
-    Public Sub SetMember(f As Object, name As String, value As Object)
-        f.GetType().GetField(name, Flags).SetValue(f, value)
-    End Sub
-
     ''' <summary>A mouse button released on the picture box at (x, y).</summary>
     Public Sub ClickAt(f As Object, x As Integer, y As Integer, Optional button As MouseButtons = MouseButtons.Left)
         Run(f, "PictureBox1_MouseUp", f, New MouseEventArgs(button, 1, x, y, 0))
@@ -113,13 +109,28 @@ Public Module Harness
     End Function
 End Module
 
-''' <summary>Closes every form a test opened and stops its dialog timers.</summary>
-Public MustInherit Class FormTests
+''' <summary>
+''' A program's Form1 under test, its buttons pressed through their handlers. Every form a test
+''' opened is closed after it, and its dialog timers stopped.
+''' </summary>
+Public MustInherit Class FormTests(Of T As {Form, New})
+    Protected f As T
+
+    Protected Sub Press(ParamArray buttons() As String)
+        For Each b In buttons
+            Run(f, b & "_Click")
+        Next
+    End Sub
+
+    Protected Function Count(name As String) As Integer
+        Return Member(f, name)
+    End Function
+
     <TearDown>
     Public Sub CloseForms()
         StopTimers()
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            f.Dispose()
+        For Each form As Form In Application.OpenForms.Cast(Of Form).ToList()
+            form.Dispose()
         Next
     End Sub
 End Class

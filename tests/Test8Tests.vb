@@ -6,19 +6,11 @@ Imports System.Drawing.Imaging
 ''' PictureBox1 in picture coordinates.
 ''' </summary>
 Public Class Test8Tests
-    Inherits FormTests
-
-    Private f As test8.Form1
+    Inherits FormTests(Of test8.Form1)
 
     <SetUp>
     Public Sub Open()
         f = Show(Of test8.Form1)()
-    End Sub
-
-    Private Sub Press(ParamArray buttons() As String)
-        For Each b In buttons
-            Run(f, b & "_Click")
-        Next
     End Sub
 
     ''' <summary>線 on, a left click on each point but the last, a right click on the last, 線 off.</summary>
@@ -49,10 +41,6 @@ Public Class Test8Tests
 
     Private Function Pt(x As Integer, y As Integer) As Point
         Return New Point(x, y)
-    End Function
-
-    Private Function Count(name As String) As Integer
-        Return Member(f, name)
     End Function
 
     Private Function LineData() As Integer(,)
@@ -88,6 +76,13 @@ Public Class Test8Tests
     Private Sub Zoom(button As String, x As Integer, y As Integer)
         Press(button)
         ClickAt(f, x, y)
+    End Sub
+
+    <Test>
+    Public Sub ShowsWithTheLineKinds()
+        Assert.IsTrue(f.Visible)
+        CollectionAssert.AreEqual({"線の種類", "実線", "点線", "見えない線"}, Combo("線の種類").Items)
+        Assert.AreEqual("線の種類", Combo("線の種類").Text)
     End Sub
 
     <Test>

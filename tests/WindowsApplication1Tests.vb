@@ -6,9 +6,7 @@ Imports System.IO
 ''' small bitmaps drawn here: a rectangle split by a vertical bar, a ring, an open stroke and a T.
 ''' </summary>
 Public Class WindowsApplication1Tests
-    Inherits FormTests
-
-    Private f As WindowsApplication1.Form1
+    Inherits FormTests(Of WindowsApplication1.Form1)
 
     Private Function Drawing(kind As String) As Bitmap
         Dim b As New Bitmap(80, 60)
@@ -43,16 +41,6 @@ Public Class WindowsApplication1Tests
         Press(buttons)
     End Sub
 
-    Private Sub Press(ParamArray buttons() As String)
-        For Each b In buttons
-            Run(f, b & "_Click")
-        Next
-    End Sub
-
-    Private Function Count(name As String) As Integer
-        Return Member(f, name)
-    End Function
-
     ''' <summary>The points of an arc, from _arc (point) or from _arc2 (point2).</summary>
     Private Function Arc(i As Integer, Optional simplified As Boolean = False) As Point()
         Dim all As Integer(,,) = Member(f, If(simplified, "_arc2", "_arc"))
@@ -85,6 +73,13 @@ Public Class WindowsApplication1Tests
 
     Private Sub AssertColour(expected As Color, actual As Color, Optional where As String = Nothing)
         Assert.AreEqual(expected.ToArgb(), actual.ToArgb(), where)
+    End Sub
+
+    <Test>
+    Public Sub ShowsItsPrompt()
+        f = Show(Of WindowsApplication1.Form1)()
+        Assert.IsTrue(f.Visible)
+        StringAssert.StartsWith("上部　「メニュー」　から必要な画像を開いてください", Member(f, "TextBox1").Text)
     End Sub
 
     <Test>
