@@ -146,6 +146,12 @@ Public Class Test8Tests
         Combo("円の太さ").SelectedIndex = 5
         Press("作成の変更")
         Assert.AreEqual({15, 2, 10}, {LineData()(3, 0), LineData()(3, 2), LineData()(3, 3)})
+
+        ClickAt(f, 400, 300)
+        Combo("円の種類").SelectedIndex = 0
+        Combo("半径").SelectedIndex = 4
+        Press("作成の変更")
+        Assert.AreEqual({20, 1}, {LineData()(3, 0), LineData()(3, 2)})
     End Sub
 
     <Test>
@@ -153,20 +159,24 @@ Public Class Test8Tests
         Draw(Pt(100, 100), Pt(150, 100), Pt(200, 100))
         DrawCircle(400, 300)
         Draw(Pt(100, 200), Pt(150, 200), Pt(200, 200))
+        Draw(Pt(100, 250), Pt(150, 250), Pt(200, 250))
         Press("選択")
-        ClickAt(f, 400, 300)
+        ClickAt(f, 150, 100)
         Answer("Yes")
         Press("作成の削除")
-        Assert.AreEqual(2, Count("L"))
-        Assert.AreEqual(1, LineData()(2, 1))
+        Assert.AreEqual(3, Count("L"))
+        Assert.AreEqual({0, 1}, {LineData()(1, 1), LineData()(2, 1)})
+        Assert.AreEqual(Pt(400, 300), CType(Member(f, "Line"), Point(,))(1, 1))
         CollectionAssert.AreEqual({Pt(100, 200), Pt(150, 200), Pt(200, 200)}, Points(2))
-
         ClickAt(f, 150, 100)
+        Assert.AreEqual(0, Count("SofN"))
+
         ClickAt(f, 150, 200)
+        ClickAt(f, 150, 250)
         Answer("OK")
         Press("作成の削除")
         Assert.AreEqual("削除できるのは１つだけです", Messages.Last)
-        Assert.AreEqual(2, Count("L"))
+        Assert.AreEqual(3, Count("L"))
     End Sub
 
     <Test>
@@ -323,6 +333,45 @@ Public Class Test8Tests
         Box("音声２").Modified = True
         Press("領域変更")
         Assert.AreEqual({3, "にばん"}, {AreaData()(1, 1), AreaData()(1, 3)})
+    End Sub
+
+    <Test>
+    Public Sub LineRegionLabelIsTheMeanAfterADeleteAndAfterACircleRegion()
+        Draw(Pt(100, 100), Pt(150, 100), Pt(200, 100))
+        Draw(Pt(100, 200), Pt(150, 200), Pt(200, 200), Pt(250, 240))
+        DrawCircle(400, 300)
+        Press("選択")
+        ClickAt(f, 150, 100)
+        Answer("Yes")
+        Press("作成の削除", "選択", "領域編集", "線領域")
+        ClickAt(f, 150, 200)
+        Speak("せん")
+        Assert.AreEqual({175, 210}, {AreaData()(1, 6), AreaData()(1, 7)})
+
+        Press("線領域", "円領域")
+        ClickAt(f, 400, 300)
+        Speak("えん")
+        Press("円領域", "線領域")
+        ClickAt(f, 150, 200)
+        Speak("せん")
+        Assert.AreEqual({175, 210}, {AreaData()(3, 6), AreaData()(3, 7)})
+    End Sub
+
+    <Test>
+    Public Sub SecondPressWithoutTypingKeepsWaitingAfterAnEarlierRegion()
+        Draw(Pt(100, 100), Pt(150, 100), Pt(200, 100))
+        Press("領域編集", "線領域")
+        ClickAt(f, 150, 100)
+        Speak("いち", "二", "三")
+        ClickAt(f, 150, 100)
+        Press("音声入力", "音声入力")
+        Assert.AreEqual(24, Count("DrawFlag"))
+        Assert.AreEqual({Nothing, Nothing, Nothing}, {AreaData()(2, 2), AreaData()(2, 3), AreaData()(2, 4)})
+
+        Box("音声１").Text = "に"
+        Box("音声１").Modified = True
+        Press("音声入力")
+        Assert.AreEqual({23, "に"}, {Count("DrawFlag"), AreaData()(2, 2)})
     End Sub
 
     <Test>

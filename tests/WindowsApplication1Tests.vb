@@ -3,7 +3,8 @@ Imports System.IO
 
 ''' <summary>
 ''' 002_WindowsApplication1's jobs through Form1's own handlers, in the order a user presses them, on
-''' small bitmaps drawn here: a rectangle split by a vertical bar, a ring, an open stroke and a T.
+''' small bitmaps drawn here: a rectangle split by a vertical bar, a ring, an open stroke, a T and a
+''' box with a stroke sticking out.
 ''' </summary>
 Public Class WindowsApplication1Tests
     Inherits FormTests(Of WindowsApplication1.Form1)
@@ -20,6 +21,9 @@ Public Class WindowsApplication1Tests
                     g.DrawEllipse(Pens.Black, 10, 10, 40, 30)
                 Case "stroke"
                     g.DrawLine(Pens.Black, 10, 10, 60, 40)
+                Case "box with a stroke"
+                    g.DrawRectangle(Pens.Black, 10, 10, 40, 30)
+                    g.DrawLine(Pens.Black, 50, 25, 70, 25)
                 Case "T"
                     g.DrawLine(Pens.Black, 10, 10, 60, 10)
                     g.DrawLine(Pens.Black, 35, 10, 35, 50)
@@ -196,6 +200,14 @@ Public Class WindowsApplication1Tests
         Assert.AreEqual({"1/1"}, Regions())
 
         Open("stroke", "Button6", "Button9", "Button11")
+        Assert.IsEmpty(Regions())
+
+        Open("box with a stroke", "Button6", "Button9")
+        Dim box = Enumerable.Range(1, Count("arc") - 1).Single(Function(i) Arc(i).First = Arc(i).Last)
+        Press("Button11")
+        Assert.AreEqual({box & "/1", box & "/1"}, Regions())
+
+        Open("T", "Button6", "Button9", "Button11")
         Assert.IsEmpty(Regions())
     End Sub
 

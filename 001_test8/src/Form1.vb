@@ -237,8 +237,8 @@ Public Class Form1
                         ' click at x = 300 stores 150.
                         Line(L, 1).X = e.X / S
                         Line(L, 1).Y = e.Y / S
-                        ptEnd.X = 1
-                        ptEnd.Y = 1
+                        ptEnd.X = -1
+                        ptEnd.Y = -1
                         DrawFlag = 2
                         線の種類.Enabled = False
                         線の太さ.Enabled = False
@@ -992,7 +992,7 @@ L8:
             Do
                 j = j + 1
                 ' Do ... Loop Until runs the body at least once. For shape j it visits Line(j, 1)
-                ' up to Line(j, LineData(j, 0)).
+                ' up to Line(j, LineData(j, 0)), or only Line(j, 1), the centre, for a circle.
                 Do
                     i = i + 1
                     DisPer = (Line(j, i).X - X) ^ 2 + (Line(j, i).Y - Y) ^ 2
@@ -1003,7 +1003,7 @@ L8:
                         DML = j
                         DMPt = i
                     End If
-                Loop Until LineData(j, 0) = i
+                Loop Until LineData(j, 0) = i Or LineData(j, 1) = 0
                 i = 0
             Loop Until j = L
 
@@ -1076,8 +1076,11 @@ L8:
     ''テキストの後始末''
     Public Function TBCrear()
         音声１.Text = ""
+        音声１.Modified = False
         音声２.Text = ""
+        音声２.Modified = False
         音声３.Text = ""
+        音声３.Modified = False
         幅選択.SelectedIndex = 0
         横.Value = 0
         縦.Value = 0
@@ -1541,8 +1544,9 @@ L8:
                             Case 5
                                 LineData(i, 0) = 25
                         End Select
-                        ' Circle style is the combo index itself: 1 outline, 2 filled.
-                        LineData(i, 2) = 円の種類.SelectedIndex
+                        ' Circle style is the combo index: 1 outline, 2 filled. The header item
+                        ' gives 1, as drawing does.
+                        LineData(i, 2) = If(円の種類.SelectedIndex = 0, 1, 円の種類.SelectedIndex)
                         Select Case 円の太さ.SelectedIndex
                             Case 0
                                 LineData(i, 3) = 3
@@ -1915,6 +1919,10 @@ L8:
                 Next
                 AreaData(A, 0) = 2
                 AreaData(A, 1) = SofN
+                ' Position and k are fields that other handlers change too (削除 and 領域削除 loop
+                ' with k, a circle region sets Position), so the sum starts them at zero.
+                Position = New Point(0, 0)
+                k = 0
                 For i = 0 To SofN
                     If Area(A, i, 1) = -1 Then
                         For j = 1 To LineData(Area(A, i, 0), 0)
@@ -1944,8 +1952,7 @@ L8:
                 AreaData(A, 5) = 1
                 AreaData(A, 6) = Position.X
                 AreaData(A, 7) = Position.Y
-                ' Position and k are fields and keep their values between clicks. They must be
-                ' zero before the next region sums into them.
+                ' Position and k are cleared again once the label is stored.
                 Position.X = 0
                 Position.Y = 0
                 k = 0
@@ -1959,6 +1966,7 @@ L8:
                 CheckBox1.Checked = AreaData(A, 5)
                 音声１.Select()
                 音声１.Text = "第一音声を入力してください。"
+                音声１.Modified = False
                 音声１.SelectAll()
 
                 ' State 22 waits for the voice texts. The next press only goes on once 音声１ reports
@@ -1984,7 +1992,10 @@ L8:
             音声入力.BackColor = Color.Tomato
             音声入力.Text = "登録"         '登録中ONの時に連続領域化抑止
             ' The label goes at the mean of all points of the line. Example: (0,0), (10,0) and
-            ' (20,30) sum to (30,30), and dividing by k = 3 gives (10,10).
+            ' (20,30) sum to (30,30), and dividing by k = 3 gives (10,10). Both start at zero, as in
+            ' the chained-region branch.
+            Position = New Point(0, 0)
+            k = 0
             For i = 1 To LineData(preArea(1), 0)
                 Position += Line(preArea(1), i)
                 k = k + 1
@@ -2009,8 +2020,7 @@ L8:
             CheckBox1.Checked = AreaData(A, 5)
 
 
-            ' This is reset for the same reason as in the chained-region branch: Position and k
-            ' are running sums.
+            ' Position and k are cleared again, as in the chained-region branch.
             Position.X = 0
             Position.Y = 0
             k = 0
@@ -2030,6 +2040,7 @@ L8:
 
             音声１.Select()
             音声１.Text = "第一音声を入力してください。"
+            音声１.Modified = False
             音声１.SelectAll()
             DrawFlag = 24
 
@@ -2081,6 +2092,7 @@ L8:
 
             音声１.Select()
             音声１.Text = "第一音声を入力してください。"
+            音声１.Modified = False
             音声１.SelectAll()
 
             DrawFlag = 26

@@ -1273,6 +1273,7 @@ lab2:               '反時計回りで黒点を検出
                         Next k
                         _arc(arc - 1, point(arc - 1), 1) = x_G
                         _arc(arc - 1, point(arc - 1), 2) = y_G
+                        _arc(arc - 1, 1, 4) = 2
                         point(arc - 1) = point(arc - 1) + 1
                         mono(cross(i, 1), cross(i, 2)) = 0
                         GoTo lab5
@@ -1962,7 +1963,7 @@ lab2:           Next j
 
     ''' <summary>
     ''' Region building. arc_hp starts at 2 for each arc, so an arc can border two regions. A closed
-    ''' arc becomes one region of its own; an arc from an endpoint (flag 2) gets 0 and joins none.
+    ''' arc becomes one region of its own; an arc at an endpoint (flag 2) gets 0 and joins none.
     ''' Then, from an arc with uses left, the walk goes from junction to junction until it reaches
     ''' an arc touching the start arc's first point. Each member is stored as (arc number, 1 if
     ''' walked first to last, -1 if last to first), and are_n is one past the last member.
@@ -1987,7 +1988,7 @@ lab2:           Next j
         i = 1
         judge = 0
         Do While judge <> 1 And i < arc
-            If arc_hp(i) = 0 Then
+            If arc_hp(i) <= 0 Then
                 i = i + 1
             Else
                 judge2 = 0
@@ -2417,7 +2418,7 @@ lab6:       For j = 1 To are_n(i) - 2
     Private cross(2000, 4) As Integer
     ''' <summary>
     ''' _arc(arc, point, field): 1 x, 2 y, 3 bend code. Field 4 is used only at point 1: 1 for a
-    ''' closed curve, 2 for a stroke started at an endpoint. At 1001 by 1001 by 5 Integers this
+    ''' closed curve, 2 for an arc with a free end. At 1001 by 1001 by 5 Integers this
     ''' array and _arc2 take about 20 MB each, and area about 12 MB.
     ''' </summary>
     Private _arc(1000, 1000, 4) As Integer
