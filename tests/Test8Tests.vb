@@ -88,9 +88,11 @@ Public Class Test8Tests
     <Test>
     Public Sub LinesTakeTheClickedPointsStyleAndWidth()
         Draw(Pt(100, 100), Pt(200, 100), Pt(200, 200))
+        Dim before = CType(Member(f, "PictureBox1"), PictureBox).Image
         Combo("線の種類").SelectedIndex = 2
         Combo("線の太さ").SelectedIndex = 4
         Draw(Pt(300, 300), Pt(350, 300), Pt(400, 350))
+        Assert.Throws(Of ArgumentException)(Function() before.Width)
 
         Assert.AreEqual(2, Count("L"))
         CollectionAssert.AreEqual({Pt(100, 100), Pt(200, 100), Pt(200, 200)}, Points(1))
@@ -279,15 +281,20 @@ Public Class Test8Tests
             CollectionAssert.AreEqual(p, Points(1))
         Next
 
-        f = Show(Of test8.Form1)()
-        Draw(Pt(100, 100), Pt(150, 100), Pt(200, 100))
-        Draw(Pt(100, 200), Pt(150, 200), Pt(200, 200))
-        Press("結合")
-        Answer("No", "OK")
-        ClickAt(f, 150, 100)
-        ClickAt(f, 150, 200)
-        Assert.AreEqual("選択し直してください", Messages.Last)
-        Assert.AreEqual(2, Count("L"))
+        ' Lines that share no end stay as they were, whether the answer is No or Yes.
+        For Each reply In {"No", "Yes"}
+            f = Show(Of test8.Form1)()
+            Draw(Pt(100, 100), Pt(150, 100), Pt(200, 100))
+            Combo("線の種類").SelectedIndex = 2
+            Draw(Pt(100, 200), Pt(150, 200), Pt(200, 200))
+            Press("結合")
+            Answer(reply, "OK")
+            ClickAt(f, 150, 200)
+            ClickAt(f, 150, 100)
+            Assert.AreEqual("選択し直してください", Messages.Last)
+            Assert.AreEqual({2, 1, 2}, {Count("L"), LineData()(1, 2), LineData()(2, 2)})
+            CollectionAssert.AreEqual({Pt(100, 200), Pt(150, 200), Pt(200, 200)}, Points(2))
+        Next
     End Sub
 
     ''' <summary>Three lines p-q, q-r and p-r, each with its midpoint, picked by their midpoints.</summary>
@@ -406,6 +413,12 @@ Public Class Test8Tests
         Assert.AreEqual(1, Count("A"))
         Assert.AreEqual({"に", 2}, {AreaData()(1, 2), Area()(1, 1, 0)})
         Assert.AreEqual(1, Combo("ComboBox6").Items.Count)
+
+        Answer("Yes")
+        Press("領域削除")
+        Answer("Yes")
+        Press("領域削除")
+        Assert.AreEqual(0, Count("A"))
     End Sub
 
     <Test>
@@ -431,6 +444,13 @@ Public Class Test8Tests
         For i = 0 To 7
             Assert.AreEqual(CStr(regions(1, i)), CStr(AreaData()(1, i)))
         Next
+
+        File.Delete(name)
+
+        f = Show(Of test8.Form1)()
+        AnswerFile(name)
+        Press("保存")
+        CollectionAssert.AreEqual({"0", "0"}, File.ReadAllLines(name))
         File.Delete(name)
     End Sub
 
@@ -446,6 +466,13 @@ Public Class Test8Tests
         Assert.AreEqual(New Size(40, 30), box.BackgroundImage.Size)
         Press("表示")
         Assert.IsNull(box.BackgroundImage)
+        AnswerFile(Nothing)
+        Press("下絵", "表示")
+        Assert.AreEqual(New Size(40, 30), box.BackgroundImage.Size)
+
+        f = Show(Of test8.Form1)()
+        Press("表示", "表示")
+        Assert.IsNull(CType(Member(f, "PictureBox1"), PictureBox).BackgroundImage)
     End Sub
 
     <Test>

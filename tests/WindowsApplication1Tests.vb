@@ -24,6 +24,13 @@ Public Class WindowsApplication1Tests
                 Case "box with a stroke"
                     g.DrawRectangle(Pens.Black, 10, 10, 40, 30)
                     g.DrawLine(Pens.Black, 50, 25, 70, 25)
+                Case "box split by a bar, with a stroke out"
+                    g.DrawRectangle(Pens.Black, 10, 10, 50, 30)
+                    g.DrawLine(Pens.Black, 35, 10, 35, 40)
+                    g.DrawLine(Pens.Black, 60, 25, 75, 25)
+                Case "lambda"
+                    g.DrawLine(Pens.Black, 12, 26, 14, 41)
+                    g.DrawLine(Pens.Black, 54, 2, 8, 44)
                 Case "T"
                     g.DrawLine(Pens.Black, 10, 10, 60, 10)
                     g.DrawLine(Pens.Black, 35, 10, 35, 50)
@@ -99,6 +106,24 @@ Public Class WindowsApplication1Tests
         Press("ファイルを開くToolStripMenuItem")
         Assert.AreSame(shown, Box().Image)
         Assert.AreSame(copy, Bitmap())
+
+        Dim name = TempFile(".bmp")
+        Using big As New Bitmap(1240, 10)
+            big.Save(name, ImageFormat.Bmp)
+        End Using
+        AnswerFile(name)
+        Answer("OK")
+        Press("ファイルを開くToolStripMenuItem")
+        Assert.AreEqual({"画像は幅1239、高さ1023ピクセルまでです"}, Messages)
+        Assert.AreSame(copy, Bitmap())
+        Press("Button6")
+        Assert.Throws(Of ArgumentException)(Function() shown.Width)
+
+        Drawing("ring").Save(name, ImageFormat.Bmp)
+        AnswerFile(name)
+        Press("ファイルを開くToolStripMenuItem")
+        File.Delete(name)
+        Assert.Throws(Of ArgumentException)(Function() copy.Width)
     End Sub
 
     <Test>
@@ -153,6 +178,11 @@ Public Class WindowsApplication1Tests
         Open("stroke", "Button6", "Button1", "Button5")
         Assert.AreEqual(1, Count("arc") - 1)
         Assert.AreEqual({New Point(10, 10), New Point(60, 40)}, {Arc(1).First, Arc(1).Last})
+
+        Open("lambda", "Button6", "Button1", "Button5")
+        Assert.AreEqual(3, Count("arc") - 1)
+        CollectionAssert.AreEquivalent({New Point(12, 26), New Point(8, 44), New Point(54, 2)}, Enumerable.Range(1, 3).Select(Function(i) Arc(i).Last))
+        CollectionAssert.AreEqual({Arc(1).First, Arc(1).First}, {Arc(2).First, Arc(3).First})
     End Sub
 
     <Test>
@@ -195,6 +225,9 @@ Public Class WindowsApplication1Tests
         Open("split rectangle", "Button6", "Button9", "Button11")
         Assert.AreEqual({"1/1 2/-1", "1/1 3/-1", "2/1 3/-1"}, Regions())
         CollectionAssert.AreEqual({1, 2, 3}, CType(Member(f, "ListBox1"), ListBox).Items)
+
+        Open("box split by a bar, with a stroke out", "Button6", "Button9", "Button11")
+        Assert.AreEqual({"1/1 2/-1", "1/1 4/-1 3/-1", "2/1 4/-1 3/-1"}, Regions())
 
         Open("ring", "Button6", "Button9", "Button11")
         Assert.AreEqual({"1/1"}, Regions())

@@ -663,14 +663,15 @@ L5:
                         GoTo L6
                     End If
                     ' The two polylines must differ and share an end with exactly equal
-                    ' coordinates. After the swap DML1 is the lower index, which survives. Either
-                    ' way it ends up with the first-clicked line's style and width.
+                    ' coordinates, or nothing is joined. After the swap DML1 is the lower index,
+                    ' which survives. Either way it ends up with the first-clicked line's style and
+                    ' width.
                     If DML1 <> DML Then
                         LineData(DML, 4) = 1
                         ReDraw()
                         Dim Ans As Object
                         Ans = MsgBox("点を結合しますか？", MsgBoxStyle.YesNo)
-                        If Ans = vbYes Then
+                        If Ans = vbYes And (Line(DML1, LineData(DML1, 0)) = Line(DML, 1) Or Line(DML1, LineData(DML1, 0)) = Line(DML, LineData(DML, 0)) Or Line(DML1, 1) = Line(DML, 1) Or Line(DML1, 1) = Line(DML, LineData(DML, 0))) Then
                             If DML < DML1 Then
                                 i = DML
                                 DML = DML1
@@ -838,6 +839,7 @@ L8:
         With PictureBox1
             ' PBH is used as the width and PBW as the height: 768 by 576 at S = 1, 1536 by 1152 at
             ' S = 2. Coordinates stay unscaled, and the ScaleTransform below does the zoom.
+            If .Image IsNot Nothing Then .Image.Dispose()
             .Image = New Bitmap(PBH * S, PBW * S)
             g1 = Graphics.FromImage(.Image)
         End With
@@ -958,6 +960,8 @@ L8:
             Loop Until i = A
         End If
         font.Dispose()
+        u.Dispose()
+        v.Dispose()
         g1.Dispose()
 
         Return j
@@ -1193,7 +1197,7 @@ L8:
         openFileDialog1.Filter = "ビットマップイメージ(*.bmp)|*.bmp"
         openFileDialog1.Title = "開くファイルを選択してください"
         openFileDialog1.RestoreDirectory = True
-        openFileDialog1.ShowDialog()
+        If openFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         ' Only the file name is kept here. The image is loaded when 表示 shows it.
         BaseIMG = openFileDialog1.FileName
         PF = 1
@@ -1304,9 +1308,9 @@ L8:
                             End If
                         Next
                     End If
-                    sw.Close()
 
                 End If
+                sw.Close()
             End If
         End If
     End Sub
@@ -1391,6 +1395,7 @@ L8:
                             End If
                         Next
                     End If
+                    sr.Close()
                     ReDraw()
                 End If
             End If
@@ -1402,7 +1407,7 @@ L8:
     Private Sub 表示_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 表示.Click
         ' PF 1 makes ReDraw clear to white, hiding any backdrop. PF 0 clears transparent so the
         ' background image shows.
-        If PF = 1 Then '下絵表示ONの時
+        If PF = 1 And BaseIMG <> "" Then '下絵表示ONの時
             If S = 1 Then
                 PF = 0
                 ' The backdrop is shown only at S = 1 because it is not scaled with the drawing.
@@ -2125,7 +2130,7 @@ L8:
 
         Dim Ans As Object
         Ans = MsgBox("領域を削除しますか？", MsgBoxStyle.YesNo)
-        If Ans = vbYes Then
+        If Ans = vbYes And A > 0 Then
             ' Regions after SA move down one. Kinds 0 and 1 carry one Area pair, kind 2
             ' AreaData(k+1, 1) pairs.
             For k = SA To A  ''消える領域が一つ前になる

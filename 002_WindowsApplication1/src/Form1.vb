@@ -13,6 +13,17 @@ Public Class Form1
         Dim ofd As New OpenFileDialog()
 
         If ofd.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            ' mono, hp2 and fil end at 1240 and 1024, and Button1 reads one past each edge, so a
+            ' larger image is refused and the previous one kept.
+            Using img = System.Drawing.Image.FromFile(ofd.FileName)
+                If img.Width > 1239 Or img.Height > 1023 Then
+                    MsgBox("画像は幅1239、高さ1023ピクセルまでです")
+                    Exit Sub
+                End If
+            End Using
+            ' The previous image and its copy are released, which also frees their file.
+            If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
+            If _bmp IsNot Nothing Then _bmp.Dispose()
             ' PictureBox1にOKされた画像を設定する
             PictureBox1.Image = System.Drawing.Image.FromFile(ofd.FileName)
             ' _bmp is a new Bitmap copied from the loaded image, so later SetPixel calls change
@@ -76,6 +87,8 @@ Public Class Form1
                 End If
             Next i
         Next j
+        ' The image loaded from the file is released once _bmp takes its place, and the file with it.
+        If PictureBox1.Image IsNot _bmp And PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
         PictureBox1.Image = _bmp
         ' After the loop above every pixel is pure black or white, so R < 125 is the same as
         ' black.
@@ -287,7 +300,7 @@ Public Class Form1
                         End If
                         If mono(i, j - 1) = 1 Then
                             term(te, 3) = 8
-                            fil(i, j) = 9
+                            fil(i, j) = 8
                         End If
                         te = te + 1
                         _bmp.SetPixel(i, j, Color.FromArgb(255, 0, 0)) '赤
@@ -1282,7 +1295,7 @@ lab2:               '反時計回りで黒点を検出
                             If mono(x_G - 1, y_G + 1) = 1 Then
                                 v(1) = -1
                                 v(2) = 1
-                                vec = 3
+                                vec = 4
                             Else
                                 v(1) = 0
                                 v(2) = -1
@@ -1674,12 +1687,14 @@ lab5:       If a < 0 Then
     ''' picture box repaints. With sel = 0 nothing is redrawn, because point(0) is 0.
     ''' </summary>
     Private Sub ListBox4_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ListBox4.SelectedIndexChanged
+        Dim g As System.Drawing.Graphics = PictureBox1.CreateGraphics()
         For i = 1 To point(ListBox4.SelectedIndex + 1) - 2
-            PictureBox1.CreateGraphics().DrawLine(System.Drawing.Pens.Red, _arc(ListBox4.SelectedIndex + 1, i, 1), _arc(ListBox4.SelectedIndex + 1, i, 2), _arc(ListBox4.SelectedIndex + 1, i + 1, 1), _arc(ListBox4.SelectedIndex + 1, i + 1, 2))
+            g.DrawLine(System.Drawing.Pens.Red, _arc(ListBox4.SelectedIndex + 1, i, 1), _arc(ListBox4.SelectedIndex + 1, i, 2), _arc(ListBox4.SelectedIndex + 1, i + 1, 1), _arc(ListBox4.SelectedIndex + 1, i + 1, 2))
         Next i
         For i = 1 To point(sel) - 2
-            PictureBox1.CreateGraphics().DrawLine(System.Drawing.Pens.Blue, _arc(sel, i, 1), _arc(sel, i, 2), _arc(sel, i + 1, 1), _arc(sel, i + 1, 2))
+            g.DrawLine(System.Drawing.Pens.Blue, _arc(sel, i, 1), _arc(sel, i, 2), _arc(sel, i + 1, 1), _arc(sel, i + 1, 2))
         Next i
+        g.Dispose()
         sel = ListBox4.SelectedIndex + 1
     End Sub
 
@@ -1856,11 +1871,13 @@ lab2:           Next j
     ''' Draws every arc from _arc, before simplification, straight to the screen.
     ''' </summary>
     Private Sub Button7_Click(sender As System.Object, e As System.EventArgs) Handles Button7.Click
+        Dim g As System.Drawing.Graphics = PictureBox1.CreateGraphics()
         For j = 1 To arc - 1
             For i = 1 To point(j) - 2
-                PictureBox1.CreateGraphics().DrawLine(System.Drawing.Pens.Blue, _arc(j, i, 1), _arc(j, i, 2), _arc(j, i + 1, 1), _arc(j, i + 1, 2))
+                g.DrawLine(System.Drawing.Pens.Blue, _arc(j, i, 1), _arc(j, i, 2), _arc(j, i + 1, 1), _arc(j, i + 1, 2))
             Next i
         Next j
+        g.Dispose()
     End Sub
 
     ''' <summary>
@@ -1868,11 +1885,13 @@ lab2:           Next j
     ''' is drawn before then.
     ''' </summary>
     Private Sub Button8_Click(sender As System.Object, e As System.EventArgs) Handles Button8.Click
+        Dim g As System.Drawing.Graphics = PictureBox1.CreateGraphics()
         For j = 1 To arc - 1
             For i = 1 To point2(j) - 2
-                PictureBox1.CreateGraphics().DrawLine(System.Drawing.Pens.Green, _arc2(j, i, 1), _arc2(j, i, 2), _arc2(j, i + 1, 1), _arc2(j, i + 1, 2))
+                g.DrawLine(System.Drawing.Pens.Green, _arc2(j, i, 1), _arc2(j, i, 2), _arc2(j, i + 1, 1), _arc2(j, i + 1, 2))
             Next i
         Next j
+        g.Dispose()
     End Sub
 
     ''' <summary>
@@ -2285,12 +2304,13 @@ lab2:           Next j
         For i = 1 To are - 1
 ' Two equal arc numbers in a row mean the walk went out along an arc and straight back, so both
 ' entries are dropped and the scan of this region starts again. Example: arcs 3, 5, 5, 7 become 3,
-' 7, and are_n falls from 5 to 3.
+' 7, each later member keeping its direction, and are_n falls from 5 to 3.
 lab6:       For j = 1 To are_n(i) - 2
                 If area(i, j, 0) = area(i, j + 1, 0) Then
                     are_n(i) = are_n(i) - 2
                     For k = j To are_n(i) - 1
                         area(i, k, 0) = area(i, k + 2, 0)
+                        area(i, k, 1) = area(i, k + 2, 1)
                     Next k
                     GoTo lab6
                 End If
@@ -2332,6 +2352,10 @@ lab6:       For j = 1 To are_n(i) - 2
             Next i
             TextBox1.Text = TextBox1.Text + "線" + CStr(area(ListBox1.SelectedIndex + 1, j, 0)) + vbCrLf
         Next j
+        g.Dispose()
+        ペン.Dispose()
+        pen2.Dispose()
+        white.Dispose()
         sel = ListBox1.SelectedIndex + 1
     End Sub
     ''' <summary>
