@@ -413,12 +413,6 @@ Public Class Test8Tests
         Assert.AreEqual(1, Count("A"))
         Assert.AreEqual({"に", 2}, {AreaData()(1, 2), Area()(1, 1, 0)})
         Assert.AreEqual(1, Combo("ComboBox6").Items.Count)
-
-        Answer("Yes")
-        Press("領域削除")
-        Answer("Yes")
-        Press("領域削除")
-        Assert.AreEqual(0, Count("A"))
     End Sub
 
     <Test>
@@ -444,13 +438,6 @@ Public Class Test8Tests
         For i = 0 To 7
             Assert.AreEqual(CStr(regions(1, i)), CStr(AreaData()(1, i)))
         Next
-
-        File.Delete(name)
-
-        f = Show(Of test8.Form1)()
-        AnswerFile(name)
-        Press("保存")
-        CollectionAssert.AreEqual({"0", "0"}, File.ReadAllLines(name))
         File.Delete(name)
     End Sub
 

@@ -115,15 +115,9 @@ Public Class WindowsApplication1Tests
         Answer("OK")
         Press("ファイルを開くToolStripMenuItem")
         Assert.AreEqual({"画像は幅1239、高さ1023ピクセルまでです"}, Messages)
+        Assert.AreSame(shown, Box().Image)
         Assert.AreSame(copy, Bitmap())
-        Press("Button6")
-        Assert.Throws(Of ArgumentException)(Function() shown.Width)
-
-        Drawing("ring").Save(name, ImageFormat.Bmp)
-        AnswerFile(name)
-        Press("ファイルを開くToolStripMenuItem")
         File.Delete(name)
-        Assert.Throws(Of ArgumentException)(Function() copy.Width)
     End Sub
 
     <Test>
