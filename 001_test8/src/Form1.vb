@@ -551,8 +551,7 @@ L4:
                         ReDraw()
                         Dim Ans As Object
                         Ans = MsgBox("点を削除しますか？", MsgBoxStyle.YesNo)
-                        ' 6 is MsgBoxResult.Yes.
-                        If Ans = 6 Then
+                        If Ans = vbYes Then
                             i = DMPt
                             ' Points after DMPt move down one. Example: deleting point 2 of 5
                             ' copies 3, 4, 5 into 2, 3, 4 and the count becomes 4.
