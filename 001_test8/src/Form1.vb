@@ -39,7 +39,7 @@ Public Class Form1
     Dim DrawFlag As Integer  'どの処理中かを表す'描画中......1 
     Dim Rubber As Integer   'ゴム線処理中か
     Dim ZoomFlag As Integer
-    Dim Mood As Integer
+    Dim Mode As Integer
     Dim ptEnd As Point ''線描画の仮終点座標
     ''' <summary>
     ''' DisMin is the squared distance of the last hit test, and DML and DMPt are the shape and
@@ -94,7 +94,7 @@ Public Class Form1
         A = 0
         DrawFlag = 0
         Rubber = 0
-        Mood = 0
+        Mode = 0
         TabControl1.SelectTab(作成Tab)
         作成削除.BackColor = Color.DarkGray
         S = 1    '倍率は１倍にする
@@ -1077,7 +1077,7 @@ L8:
 
 
     ''テキストの後始末''
-    Public Function TBCrear()
+    Public Function TBClear()
         音声１.Text = ""
         音声１.Modified = False
         音声２.Text = ""
@@ -1156,8 +1156,8 @@ L8:
     ''作成削除.タブ選択時''
     Private Sub 作成削除_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 作成削除.Click
         ' Mode buttons act only at DrawFlag 0, so no operation is left half done across tabs.
-        If DrawFlag = 0 And Mood <> 0 Then       ''編集中は押せないようにする
-            Mood = 0
+        If DrawFlag = 0 And Mode <> 0 Then       ''編集中は押せないようにする
+            Mode = 0
             TabControl1.SelectTab(図編集Tab)
             TabControl1.SelectTab(作成Tab)
             作成削除.BackColor = Color.DarkGray
@@ -1169,8 +1169,8 @@ L8:
     ''図編集.タブ選択時''
     Private Sub 図編集_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 図編集.Click
 
-        If DrawFlag = 0 And Mood <> 1 Then       ''編集中は押せないようにする
-            Mood = 1
+        If DrawFlag = 0 And Mode <> 1 Then       ''編集中は押せないようにする
+            Mode = 1
             TabControl1.SelectTab(作成Tab)
             TabControl1.SelectTab(図編集Tab)
             作成削除.BackColor = Color.Transparent
@@ -1180,8 +1180,8 @@ L8:
     End Sub
 
     Private Sub 領域編集_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 領域編集.Click
-        If DrawFlag = 0 And Mood <> 2 Then       ''編集中は押せないようにする
-            Mood = 2
+        If DrawFlag = 0 And Mode <> 2 Then       ''編集中は押せないようにする
+            Mode = 2
             TabControl1.SelectTab(図編集Tab)
             TabControl1.SelectTab(領域編集Tab)
             作成削除.BackColor = Color.Transparent
@@ -1989,7 +1989,7 @@ L8:
             音声入力.Text = "音声入力"
             CheckBox1.Enabled = False
             FreeSelect()
-            TBCrear()
+            TBClear()
 
         ElseIf DrawFlag = 23 And SofN = 1 Then
 
@@ -2057,7 +2057,7 @@ L8:
             音声入力.Text = "音声入力"
             CheckBox1.Enabled = False
             FreeSelect()
-            TBCrear()
+            TBClear()
 
 
         ElseIf DrawFlag = 25 And SofN = 1 Then
@@ -2109,7 +2109,7 @@ L8:
             音声入力.Text = "音声入力"
             CheckBox1.Enabled = False
             FreeSelect()
-            TBCrear()
+            TBClear()
         Else
             Beep()
         End If
@@ -2260,13 +2260,13 @@ L8:
 
     ''新規作成時のタブ切り替えを無効化''
     Private Sub TabControl1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
-        ' The tab snaps back to the one for Mood, so tab headers cannot change the mode. Only the
-        ' three mode buttons set Mood.
-        If Mood = 0 Then
+        ' The tab snaps back to the one for Mode, so tab headers cannot change the mode. Only the
+        ' three mode buttons set Mode.
+        If Mode = 0 Then
             TabControl1.SelectTab(作成Tab)
-        ElseIf Mood = 1 Then
+        ElseIf Mode = 1 Then
             TabControl1.SelectTab(図編集Tab)
-        ElseIf Mood = 2 Then
+        ElseIf Mode = 2 Then
             TabControl1.SelectTab(領域編集Tab)
         End If
     End Sub

@@ -5,7 +5,7 @@
 ''' current arc number. Button11 keeps arc_att, att and clock from earlier runs.
 ''' </summary>
 Public Class Form1
-    Private Sub From1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Me.TextBox1.Text = "上部　「メニュー」　から必要な画像を開いてください" + vbCrLf
     End Sub
 
