@@ -4,8 +4,8 @@ Imports System.IO
 Public Class Form1
 
     ''共通変数''
-    Const PBH As Integer = 768
-    Const PBW As Integer = 576
+    Const PBW As Integer = 768
+    Const PBH As Integer = 576
 
     Dim L As Integer 'これまで描いていたものの数
     ''' <summary>
@@ -173,7 +173,7 @@ Public Class Form1
             S = 2
             zoomPoint.X = e.X * S / S2 - 200
             zoomPoint.Y = e.Y * S / S2 - 200
-            ' ReDraw must come before the scroll. It makes the PBH*S by PBW*S bitmap, and the
+            ' ReDraw must come before the scroll. It makes the PBW*S by PBH*S bitmap, and the
             ' AutoSize picture box grows to it. Without that the panel has no room to scroll to
             ' zoomPoint.
             ReDraw()
@@ -836,10 +836,10 @@ L8:
         Dim g1 As Graphics
 
         With PictureBox1
-            ' PBH is used as the width and PBW as the height: 768 by 576 at S = 1, 1536 by 1152 at
+            ' The bitmap is PBW by PBH times S: 768 by 576 at S = 1, 1536 by 1152 at
             ' S = 2. Coordinates stay unscaled, and the ScaleTransform below does the zoom.
             If .Image IsNot Nothing Then .Image.Dispose()
-            .Image = New Bitmap(PBH * S, PBW * S)
+            .Image = New Bitmap(PBW * S, PBH * S)
             g1 = Graphics.FromImage(.Image)
         End With
 
