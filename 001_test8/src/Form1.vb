@@ -861,7 +861,7 @@ L8:
 
         ' Shapes are drawn from L downwards, so lower indices end up on top.
         For i = L To 0 Step -1
-            Dim p As New Pen((Color.Black))
+            Dim p As New Pen(Color.Black)
             If (LineData(i, 1)) = 1 Then
                 '線描画
                 For j = 1 To LineData(i, 0) - 1
@@ -1893,7 +1893,7 @@ L8:
                     ElseIf i Mod 2 = 1 Then
                         j = j + 1
                         InforArea(j, 1) = 1
-                        InforArea(j, 0) = preArea(((i + 1) / 2))
+                        InforArea(j, 0) = preArea((i + 1) / 2)
                         areakai = CalPt(i + 1)
                         CalPt(i + 1).X = 0
                         CalPt(i + 1).Y = 0
