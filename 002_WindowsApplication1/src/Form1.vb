@@ -80,10 +80,10 @@ Public Class Form1
             For i = 0 To _bmp.Width - 1
                 If mono(i, j) > kido Then
                     _bmp.SetPixel(i, j, Color.White)
-                    mono(i, j) = 0
+                    mono(i, j) = white
                 Else
                     _bmp.SetPixel(i, j, Color.Black)
-                    mono(i, j) = 1
+                    mono(i, j) = black
                 End If
             Next i
         Next j
@@ -96,10 +96,10 @@ Public Class Form1
             For j = 0 To _bmp.Height - 1
                 color = _bmp.GetPixel(i, j)
                 If color.R < 125 Then
-                    p3(i, j) = 1
+                    p3(i, j) = black
                     p = p + 1
                 Else
-                    p3(i, j) = 0
+                    p3(i, j) = white
                     q = q + 1
                 End If
             Next j
@@ -117,7 +117,7 @@ Public Class Form1
             ' never thinned.
             For j = 1 To bmp_h - 1
                 For i = 1 To bmp_w - 1
-                    If p3(i, j) = 1 Then
+                    If p3(i, j) = black Then
                         '黒黒黒　　白白白　　を満たすかどうか
                         '黒黒黒　or  黒黒白　黒黒黒だけでなく黒黒白（右上）も消したい。
                         '白白白　　白白白
@@ -139,7 +139,7 @@ Public Class Form1
                         ' turns -1 into 1) and as white in p1_tmp.
                         For k = 0 To 8
                             If p1(k) = -1 Then
-                                p1_tmp(k) = 0
+                                p1_tmp(k) = white
                             Else
                                 p1_tmp(k) = p1(k)
                             End If
@@ -156,7 +156,7 @@ Public Class Form1
                         Next k
                         If a >= 2 Then
                             For k = 1 To 8
-                                If p1(k) = 1 Then a = a + 1
+                                If p1(k) = black Then a = a + 1
                             Next k
                             If a >= 1 Then
                                 a = 0
@@ -204,7 +204,7 @@ Public Class Form1
                 For i = 0 To bmp_w
                     If p3(i, j) = -1 Then
                         _bmp.SetPixel(i, j, Color.FromArgb(255, 255, 255))
-                        p3(i, j) = 0
+                        p3(i, j) = white
                     End If
                 Next i
             Next j
@@ -236,9 +236,9 @@ Public Class Form1
         For j = 0 To _bmp.Height - 1
             For i = 0 To _bmp.Width - 1
                 If mono(i, j) > kido Then
-                    mono(i, j) = 0
+                    mono(i, j) = white
                 Else
-                    mono(i, j) = 1
+                    mono(i, j) = black
                 End If
             Next i
         Next j
@@ -253,15 +253,15 @@ Public Class Form1
             For i = 1 To _bmp.Width
                 hp = 0
                 hp2(i, j) = 0
-                If mono(i, j) = 1 Then
-                    If mono(i + 1, j) = 1 Then hp = hp + 1
-                    If mono(i + 1, j - 1) = 1 Then hp = hp + 1
-                    If mono(i, j - 1) = 1 Then hp = hp + 1
-                    If mono(i - 1, j - 1) = 1 Then hp = hp + 1
-                    If mono(i - 1, j) = 1 Then hp = hp + 1
-                    If mono(i - 1, j + 1) = 1 Then hp = hp + 1
-                    If mono(i, j + 1) = 1 Then hp = hp + 1
-                    If mono(i + 1, j + 1) = 1 Then hp = hp + 1
+                If mono(i, j) = black Then
+                    If mono(i + 1, j) = black Then hp = hp + 1
+                    If mono(i + 1, j - 1) = black Then hp = hp + 1
+                    If mono(i, j - 1) = black Then hp = hp + 1
+                    If mono(i - 1, j - 1) = black Then hp = hp + 1
+                    If mono(i - 1, j) = black Then hp = hp + 1
+                    If mono(i - 1, j + 1) = black Then hp = hp + 1
+                    If mono(i, j + 1) = black Then hp = hp + 1
+                    If mono(i + 1, j + 1) = black Then hp = hp + 1
                     ' One black neighbor: a stroke endpoint. There is only one neighbor, so
                     ' exactly one direction code is stored. term(te, 4) starts at 1, the number of
                     ' traces still to start here.
@@ -270,35 +270,35 @@ Public Class Form1
                         term(te, 2) = j
                         term(te, 4) = hp
                         hp2(i, j) = 1
-                        If mono(i - 1, j - 1) = 1 Then
+                        If mono(i - 1, j - 1) = black Then
                             term(te, 3) = 1
                             fil(i, j) = 1
                         End If
-                        If mono(i - 1, j) = 1 Then
+                        If mono(i - 1, j) = black Then
                             term(te, 3) = 2
                             fil(i, j) = 2
                         End If
-                        If mono(i - 1, j + 1) = 1 Then
+                        If mono(i - 1, j + 1) = black Then
                             term(te, 3) = 3
                             fil(i, j) = 3
                         End If
-                        If mono(i, j + 1) = 1 Then
+                        If mono(i, j + 1) = black Then
                             term(te, 3) = 4
                             fil(i, j) = 4
                         End If
-                        If mono(i + 1, j + 1) = 1 Then
+                        If mono(i + 1, j + 1) = black Then
                             term(te, 3) = 5
                             fil(i, j) = 5
                         End If
-                        If mono(i + 1, j - 1) = 1 Then
+                        If mono(i + 1, j - 1) = black Then
                             term(te, 3) = 7
                             fil(i, j) = 7
                         End If
-                        If mono(i + 1, j) = 1 Then
+                        If mono(i + 1, j) = black Then
                             term(te, 3) = 6
                             fil(i, j) = 6
                         End If
-                        If mono(i, j - 1) = 1 Then
+                        If mono(i, j - 1) = black Then
                             term(te, 3) = 8
                             fil(i, j) = 8
                         End If
@@ -314,82 +314,82 @@ Public Class Form1
                         carb(ca, 1) = i
                         carb(ca, 2) = j
                         pa = ca
-                        If mono(i - 1, j - 1) = 1 And mono(i - 1, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i - 1, j + 1) = black Then
                             carb(ca, 3) = 9
                             fil(i, j) = 9
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j) = 1 And mono(i, j + 1) = 1 Then
+                        If mono(i - 1, j) = black And mono(i, j + 1) = black Then
                             carb(ca, 3) = 10
                             fil(i, j) = 10
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j + 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j + 1) = black And mono(i + 1, j + 1) = black Then
                             carb(ca, 3) = 11
                             fil(i, j) = 11
                             ca = ca + 1
                         End If
-                        If mono(i, j + 1) = 1 And mono(i + 1, j) = 1 Then
+                        If mono(i, j + 1) = black And mono(i + 1, j) = black Then
                             carb(ca, 3) = 12
                             fil(i, j) = 12
                             ca = ca + 1
                         End If
-                        If mono(i + 1, j - 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i + 1, j - 1) = black And mono(i + 1, j + 1) = black Then
                             carb(ca, 3) = 13
                             fil(i, j) = 13
                             ca = ca + 1
                         End If
-                        If mono(i, j - 1) = 1 And mono(i + 1, j) = 1 Then
+                        If mono(i, j - 1) = black And mono(i + 1, j) = black Then
                             carb(ca, 3) = 14
                             fil(i, j) = 14
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i + 1, j - 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i + 1, j - 1) = black Then
                             carb(ca, 3) = 15
                             fil(i, j) = 15
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j) = 1 And mono(i, j - 1) = 1 Then
+                        If mono(i - 1, j) = black And mono(i, j - 1) = black Then
                             carb(ca, 3) = 16
                             fil(i, j) = 16
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i, j + 1) = black Then
                             carb(ca, 3) = 17
                             fil(i, j) = 17
                             ca = ca + 1
                         End If
-                        If mono(i + 1, j - 1) = 1 And mono(i, j + 1) = 1 Then
+                        If mono(i + 1, j - 1) = black And mono(i, j + 1) = black Then
                             carb(ca, 3) = 18
                             fil(i, j) = 18
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j) = black And mono(i + 1, j + 1) = black Then
                             carb(ca, 3) = 19
                             fil(i, j) = 19
                             ca = ca + 1
                         End If
-                        If mono(i, j - 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i, j - 1) = black And mono(i + 1, j + 1) = black Then
                             carb(ca, 3) = 20
                             fil(i, j) = 20
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j + 1) = 1 And mono(i + 1, j) = 1 Then
+                        If mono(i - 1, j + 1) = black And mono(i + 1, j) = black Then
                             carb(ca, 3) = 21
                             fil(i, j) = 21
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i + 1, j) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i + 1, j) = black Then
                             carb(ca, 3) = 22
                             fil(i, j) = 22
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j) = 1 And mono(i + 1, j - 1) = 1 Then
+                        If mono(i - 1, j) = black And mono(i + 1, j - 1) = black Then
                             carb(ca, 3) = 23
                             fil(i, j) = 23
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j + 1) = 1 And mono(i, j - 1) = 1 Then
+                        If mono(i - 1, j + 1) = black And mono(i, j - 1) = black Then
                             carb(ca, 3) = 24
                             fil(i, j) = 24
                             ca = ca + 1
@@ -413,166 +413,166 @@ Public Class Form1
                         carb(ca, 2) = j
                         pa = ca
                         pa2 = cr
-                        If mono(i - 1, j - 1) = 1 And mono(i + 1, j - 1) = 1 And mono(i, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i + 1, j - 1) = black And mono(i, j + 1) = black Then
                             cross(cr, 3) = 25
                             fil(i, j) = 25
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i + 1, j - 1) = 1 And mono(i - 1, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i + 1, j - 1) = black And mono(i - 1, j + 1) = black Then
                             cross(cr, 3) = 26
                             fil(i, j) = 26
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i + 1, j - 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i + 1, j - 1) = black And mono(i + 1, j + 1) = black Then
                             cross(cr, 3) = 27
                             fil(i, j) = 27
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i - 1, j + 1) = 1 And mono(i + 1, j) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i - 1, j + 1) = black And mono(i + 1, j) = black Then
                             cross(cr, 3) = 28
                             fil(i, j) = 28
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i - 1, j + 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i - 1, j + 1) = black And mono(i + 1, j + 1) = black Then
                             cross(cr, 3) = 29
                             fil(i, j) = 29
                             cr = cr + 1
                         End If
-                        If mono(i, j - 1) = 1 And mono(i - 1, j + 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i, j - 1) = black And mono(i - 1, j + 1) = black And mono(i + 1, j + 1) = black Then
                             cross(cr, 3) = 30
                             fil(i, j) = 30
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j + 1) = 1 And mono(i + 1, j - 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j + 1) = black And mono(i + 1, j - 1) = black And mono(i + 1, j + 1) = black Then
                             cross(cr, 3) = 31
                             fil(i, j) = 31
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j) = 1 And mono(i + 1, j - 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j) = black And mono(i + 1, j - 1) = black And mono(i + 1, j + 1) = black Then
                             cross(cr, 3) = 32
                             fil(i, j) = 32
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j) = 1 And mono(i, j - 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j) = black And mono(i, j - 1) = black And mono(i + 1, j + 1) = black Then
                             cross(cr, 3) = 33
                             fil(i, j) = 33
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j) = 1 And mono(i, j + 1) = 1 And mono(i + 1, j - 1) = 1 Then
+                        If mono(i - 1, j) = black And mono(i, j + 1) = black And mono(i + 1, j - 1) = black Then
                             cross(cr, 3) = 34
                             fil(i, j) = 34
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i, j + 1) = 1 And mono(i + 1, j) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i, j + 1) = black And mono(i + 1, j) = black Then
                             cross(cr, 3) = 35
                             fil(i, j) = 35
                             cr = cr + 1
                         End If
-                        If mono(i, j - 1) = 1 And mono(i - 1, j + 1) = 1 And mono(i + 1, j) = 1 Then
+                        If mono(i, j - 1) = black And mono(i - 1, j + 1) = black And mono(i + 1, j) = black Then
                             cross(cr, 3) = 36
                             fil(i, j) = 36
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j) = 1 And mono(i + 1, j) = 1 And mono(i, j + 1) = 1 Then
+                        If mono(i - 1, j) = black And mono(i + 1, j) = black And mono(i, j + 1) = black Then
                             cross(cr, 3) = 37
                             fil(i, j) = 37
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j) = 1 And mono(i + 1, j) = 1 And mono(i, j - 1) = 1 Then
+                        If mono(i - 1, j) = black And mono(i + 1, j) = black And mono(i, j - 1) = black Then
                             cross(cr, 3) = 38
                             fil(i, j) = 38
                             cr = cr + 1
                         End If
-                        If mono(i, j - 1) = 1 And mono(i + 1, j) = 1 And mono(i, j + 1) = 1 Then
+                        If mono(i, j - 1) = black And mono(i + 1, j) = black And mono(i, j + 1) = black Then
                             cross(cr, 3) = 39
                             fil(i, j) = 39
                             cr = cr + 1
                         End If
-                        If mono(i, j - 1) = 1 And mono(i - 1, j) = 1 And mono(i, j + 1) = 1 Then
+                        If mono(i, j - 1) = black And mono(i - 1, j) = black And mono(i, j + 1) = black Then
                             cross(cr, 3) = 40
                             fil(i, j) = 40
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i, j - 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i, j - 1) = black And mono(i + 1, j + 1) = black Then
                             carb(ca, 3) = 50
                             fil(i, j) = 50
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i, j + 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i, j + 1) = black And mono(i + 1, j + 1) = black Then
                             carb(ca, 3) = 51
                             fil(i, j) = 51
                             ca = ca + 1
                         End If
-                        If mono(i, j - 1) = 1 And mono(i + 1, j - 1) = 1 And mono(i - 1, j + 1) = 1 Then
+                        If mono(i, j - 1) = black And mono(i + 1, j - 1) = black And mono(i - 1, j + 1) = black Then
                             carb(ca, 3) = 52
                             fil(i, j) = 52
                             ca = ca + 1
                         End If
-                        If mono(i + 1, j - 1) = 1 And mono(i - 1, j + 1) = 1 And mono(i, j + 1) = 1 Then
+                        If mono(i + 1, j - 1) = black And mono(i - 1, j + 1) = black And mono(i, j + 1) = black Then
                             carb(ca, 3) = 53
                             fil(i, j) = 53
                             ca = ca + 1
                         End If
                         ' mono holds only 0 and 1, so using the bare value in And gives the same
-                        ' result as testing = 1.
-                        If mono(i - 1, j - 1) = 1 And mono(i, j - 1) = 1 And mono(i - 1, j + 1) Then
+                        ' result as testing = black.
+                        If mono(i - 1, j - 1) = black And mono(i, j - 1) = black And mono(i - 1, j + 1) Then
                             carb(ca, 3) = 54
                             fil(i, j) = 54
                             ca = ca + 1
                         End If
-                        If mono(i + 1, j - 1) = 1 And mono(i, j + 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i + 1, j - 1) = black And mono(i, j + 1) = black And mono(i + 1, j + 1) = black Then
                             carb(ca, 3) = 55
                             fil(i, j) = 55
                             ca = ca + 1
                         End If
-                        If mono(i, j - 1) = 1 And mono(i + 1, j - 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i, j - 1) = black And mono(i + 1, j - 1) = black And mono(i + 1, j + 1) = black Then
                             carb(ca, 3) = 56
                             fil(i, j) = 56
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i - 1, j + 1) = 1 And mono(i, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i - 1, j + 1) = black And mono(i, j + 1) = black Then
                             carb(ca, 3) = 57
                             fil(i, j) = 57
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i - 1, j) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i - 1, j) = black And mono(i + 1, j + 1) = black Then
                             carb(ca, 3) = 58
                             fil(i, j) = 58
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j) = 1 And mono(i + 1, j - 1) = 1 And mono(i - 1, j + 1) = 1 Then
+                        If mono(i - 1, j) = black And mono(i + 1, j - 1) = black And mono(i - 1, j + 1) = black Then
                             carb(ca, 3) = 59
                             fil(i, j) = 59
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j + 1) = 1 And mono(i + 1, j - 1) = 1 And mono(i + 1, j) = 1 Then
+                        If mono(i - 1, j + 1) = black And mono(i + 1, j - 1) = black And mono(i + 1, j) = black Then
                             carb(ca, 3) = 60
                             fil(i, j) = 60
                             ca = ca + 1
                         End If
-                        ' Bare values in And give the same result as the = 1 tests, because mono
+                        ' Bare values in And give the same result as the = black tests, because mono
                         ' holds only 0 and 1.
                         If mono(i - 1, j - 1) And mono(i + 1, j) And mono(i + 1, j + 1) Then
                             carb(ca, 3) = 61
                             fil(i, j) = 61
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i - 1, j) = 1 And mono(i + 1, j - 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i - 1, j) = black And mono(i + 1, j - 1) = black Then
                             carb(ca, 3) = 62
                             fil(i, j) = 62
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j) = 1 And mono(i - 1, j + 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j) = black And mono(i - 1, j + 1) = black And mono(i + 1, j + 1) = black Then
                             carb(ca, 3) = 63
                             fil(i, j) = 63
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i + 1, j - 1) = 1 And mono(i + 1, j) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i + 1, j - 1) = black And mono(i + 1, j) = black Then
                             carb(ca, 3) = 64
                             fil(i, j) = 64
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j + 1) = 1 And mono(i + 1, j) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j + 1) = black And mono(i + 1, j) = black And mono(i + 1, j + 1) = black Then
                             carb(ca, 3) = 65
                             fil(i, j) = 65
                             ca = ca + 1
@@ -599,112 +599,112 @@ Public Class Form1
                         carb(ca, 2) = j
                         pa = ca
                         pa2 = cr
-                        If mono(i - 1, j - 1) = 1 And mono(i + 1, j - 1) = 1 And mono(i - 1, j + 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i + 1, j - 1) = black And mono(i - 1, j + 1) = black And mono(i + 1, j + 1) = black Then
                             cross(cr, 3) = 41
                             fil(i, j) = 41
                             cross(cr, 4) = hp
                             hp2(i, j) = 4
                             cr = cr + 1
                         End If
-                        If mono(i, j - 1) = 1 And mono(i - 1, j) = 1 And mono(i, j + 1) = 1 And mono(i + 1, j) = 1 Then
+                        If mono(i, j - 1) = black And mono(i - 1, j) = black And mono(i, j + 1) = black And mono(i + 1, j) = black Then
                             cross(cr, 3) = 42
                             fil(i, j) = 42
                             cross(cr, 4) = hp
                             hp2(i, j) = 4
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i - 1, j + 1) = 1 And mono(i, j + 1) = 1 And mono(i + 1, j - 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i - 1, j + 1) = black And mono(i, j + 1) = black And mono(i + 1, j - 1) = black Then
                             fil(i, j) = 66
                             cross(cr, 3) = 66
                             cross(cr, 4) = 3
                             hp2(i, j) = 6
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i + 1, j + 1) = 1 And mono(i, j + 1) = 1 And mono(i + 1, j - 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i + 1, j + 1) = black And mono(i, j + 1) = black And mono(i + 1, j - 1) = black Then
                             fil(i, j) = 67
                             cross(cr, 3) = 67
                             cross(cr, 4) = 3
                             hp2(i, j) = 6
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i - 1, j + 1) = 1 And mono(i + 1, j) = 1 And mono(i + 1, j - 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i - 1, j + 1) = black And mono(i + 1, j) = black And mono(i + 1, j - 1) = black Then
                             fil(i, j) = 68
                             cross(cr, 3) = 68
                             cross(cr, 4) = 3
                             hp2(i, j) = 6
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i - 1, j + 1) = 1 And mono(i + 1, j) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i - 1, j + 1) = black And mono(i + 1, j) = black And mono(i + 1, j + 1) = black Then
                             fil(i, j) = 69
                             cross(cr, 3) = 69
                             cross(cr, 4) = 3
                             hp2(i, j) = 6
                             cr = cr + 1
                         End If
-                        If mono(i, j - 1) = 1 And mono(i - 1, j + 1) = 1 And mono(i + 1, j + 1) = 1 And mono(i + 1, j - 1) = 1 Then
+                        If mono(i, j - 1) = black And mono(i - 1, j + 1) = black And mono(i + 1, j + 1) = black And mono(i + 1, j - 1) = black Then
                             fil(i, j) = 70
                             cross(cr, 3) = 70
                             cross(cr, 4) = 3
                             hp2(i, j) = 6
                             cr = cr + 1
                         End If
-                        If mono(i, j - 1) = 1 And mono(i - 1, j + 1) = 1 And mono(i + 1, j + 1) = 1 And mono(i - 1, j - 1) = 1 Then
+                        If mono(i, j - 1) = black And mono(i - 1, j + 1) = black And mono(i + 1, j + 1) = black And mono(i - 1, j - 1) = black Then
                             fil(i, j) = 71
                             cross(cr, 3) = 71
                             cross(cr, 4) = 3
                             hp2(i, j) = 6
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j) = 1 And mono(i - 1, j + 1) = 1 And mono(i + 1, j + 1) = 1 And mono(i + 1, j - 1) = 1 Then
+                        If mono(i - 1, j) = black And mono(i - 1, j + 1) = black And mono(i + 1, j + 1) = black And mono(i + 1, j - 1) = black Then
                             fil(i, j) = 72
                             cross(cr, 3) = 72
                             cross(cr, 4) = 3
                             hp2(i, j) = 6
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j) = 1 And mono(i - 1, j - 1) = 1 And mono(i + 1, j + 1) = 1 And mono(i + 1, j - 1) = 1 Then
+                        If mono(i - 1, j) = black And mono(i - 1, j - 1) = black And mono(i + 1, j + 1) = black And mono(i + 1, j - 1) = black Then
                             fil(i, j) = 73
                             cross(cr, 3) = 73
                             cross(cr, 4) = 3
                             hp2(i, j) = 6
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i + 1, j - 1) = 1 And mono(i + 1, j) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i + 1, j - 1) = black And mono(i + 1, j) = black And mono(i + 1, j + 1) = black Then
                             carb(ca, 3) = 74
                             fil(i, j) = 74
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j + 1) = 1 And mono(i + 1, j - 1) = 1 And mono(i + 1, j) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j + 1) = black And mono(i + 1, j - 1) = black And mono(i + 1, j) = black And mono(i + 1, j + 1) = black Then
                             carb(ca, 3) = 76
                             fil(i, j) = 76
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i, j - 1) = 1 And mono(i + 1, j - 1) = 1 And mono(i - 1, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i, j - 1) = black And mono(i + 1, j - 1) = black And mono(i - 1, j + 1) = black Then
                             carb(ca, 3) = 77
                             fil(i, j) = 77
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i, j - 1) = 1 And mono(i + 1, j - 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i, j - 1) = black And mono(i + 1, j - 1) = black And mono(i + 1, j + 1) = black Then
                             carb(ca, 3) = 79
                             fil(i, j) = 79
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i - 1, j) = 1 And mono(i - 1, j + 1) = 1 And mono(i + 1, j - 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i - 1, j) = black And mono(i - 1, j + 1) = black And mono(i + 1, j - 1) = black Then
                             carb(ca, 3) = 80
                             fil(i, j) = 80
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i - 1, j) = 1 And mono(i - 1, j + 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i - 1, j) = black And mono(i - 1, j + 1) = black And mono(i + 1, j + 1) = black Then
                             carb(ca, 3) = 82
                             fil(i, j) = 82
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j + 1) = 1 And mono(i, j + 1) = 1 And mono(i + 1, j + 1) = 1 And mono(i - 1, j - 1) = 1 Then
+                        If mono(i - 1, j + 1) = black And mono(i, j + 1) = black And mono(i + 1, j + 1) = black And mono(i - 1, j - 1) = black Then
                             carb(ca, 3) = 83
                             fil(i, j) = 83
                             ca = ca + 1
                         End If
-                        If mono(i - 1, j + 1) = 1 And mono(i, j + 1) = 1 And mono(i + 1, j + 1) = 1 And mono(i + 1, j - 1) = 1 Then
+                        If mono(i - 1, j + 1) = black And mono(i, j + 1) = black And mono(i + 1, j + 1) = black And mono(i + 1, j - 1) = black Then
                             carb(ca, 3) = 85
                             fil(i, j) = 85
                             ca = ca + 1
@@ -724,22 +724,22 @@ Public Class Form1
                         cross(cr, 1) = i
                         cross(cr, 2) = j
                         pa2 = cr
-                        If mono(i - 1, j - 1) = 1 And mono(i + 1, j) = 1 And mono(i + 1, j - 1) = 1 And mono(i - 1, j + 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i + 1, j) = black And mono(i + 1, j - 1) = black And mono(i - 1, j + 1) = black And mono(i + 1, j + 1) = black Then
                             fil(i, j) = 75
                             cross(cr, 3) = 75
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i, j - 1) = 1 And mono(i + 1, j - 1) = 1 And mono(i - 1, j + 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i, j - 1) = black And mono(i + 1, j - 1) = black And mono(i - 1, j + 1) = black And mono(i + 1, j + 1) = black Then
                             fil(i, j) = 78
                             cross(cr, 3) = 78
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i - 1, j) = 1 And mono(i + 1, j - 1) = 1 And mono(i - 1, j + 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i - 1, j) = black And mono(i + 1, j - 1) = black And mono(i - 1, j + 1) = black And mono(i + 1, j + 1) = black Then
                             fil(i, j) = 81
                             cross(cr, 3) = 81
                             cr = cr + 1
                         End If
-                        If mono(i - 1, j - 1) = 1 And mono(i, j + 1) = 1 And mono(i + 1, j - 1) = 1 And mono(i - 1, j + 1) = 1 And mono(i + 1, j + 1) = 1 Then
+                        If mono(i - 1, j - 1) = black And mono(i, j + 1) = black And mono(i + 1, j - 1) = black And mono(i - 1, j + 1) = black And mono(i + 1, j + 1) = black Then
                             fil(i, j) = 84
                             cross(cr, 3) = 84
                             cr = cr + 1
@@ -783,7 +783,7 @@ lab7:
                     y_G = cross(i, 2)
                     x0 = cross(i, 1)
                     y0 = cross(i, 2)
-                    mono(x_G, y_G) = 0
+                    mono(x_G, y_G) = white
                     a = 0
                     b = 0
                     _arc(arc, point(arc), 1) = x_G
@@ -797,35 +797,35 @@ lab7:
                     ' upper left, left, lower left, down, lower right, right, upper right. vec
                     ' numbers these 1 to 8, and v holds the matching (dx, dy). A junction with no
                     ' black neighbor left has its branch count cleared, and the scan restarts.
-                    If mono(x_G, y_G - 1) = 1 Then
+                    If mono(x_G, y_G - 1) = black Then
                         v(1) = 0
                         v(2) = -1
                         vec = 1
-                    ElseIf mono(x_G - 1, y_G - 1) = 1 Then
+                    ElseIf mono(x_G - 1, y_G - 1) = black Then
                         v(1) = -1
                         v(2) = -1
                         vec = 2
-                    ElseIf mono(x_G - 1, y_G) = 1 Then
+                    ElseIf mono(x_G - 1, y_G) = black Then
                         v(1) = -1
                         v(2) = 0
                         vec = 3
-                    ElseIf mono(x_G - 1, y_G + 1) = 1 Then
+                    ElseIf mono(x_G - 1, y_G + 1) = black Then
                         v(1) = -1
                         v(2) = 1
                         vec = 4
-                    ElseIf mono(x_G, y_G + 1) = 1 Then
+                    ElseIf mono(x_G, y_G + 1) = black Then
                         v(1) = 0
                         v(2) = 1
                         vec = 5
-                    ElseIf mono(x_G + 1, y_G + 1) = 1 Then
+                    ElseIf mono(x_G + 1, y_G + 1) = black Then
                         v(1) = 1
                         v(2) = 1
                         vec = 6
-                    ElseIf mono(x_G + 1, y_G) = 1 Then
+                    ElseIf mono(x_G + 1, y_G) = black Then
                         v(1) = 1
                         v(2) = 0
                         vec = 7
-                    ElseIf mono(x_G + 1, y_G - 1) = 1 Then
+                    ElseIf mono(x_G + 1, y_G - 1) = black Then
                         v(1) = 1
                         v(2) = -1
                         vec = 8
@@ -838,11 +838,11 @@ lab7:
                     ' and the third is taken without a test.
                     If hp2(x_G, y_G) = 6 Then
                         If fil(x_G, y_G) = 66 Or fil(x_G, y_G) = 67 Or fil(x_G, y_G) = 84 Then
-                            If mono(x_G - 1, y_G - 1) = 1 Then
+                            If mono(x_G - 1, y_G - 1) = black Then
                                 v(1) = -1
                                 v(2) = -1
                                 vec = 2
-                            ElseIf mono(x_G, y_G + 1) = 1 Then
+                            ElseIf mono(x_G, y_G + 1) = black Then
                                 v(1) = 0
                                 v(2) = 1
                                 vec = 5
@@ -853,11 +853,11 @@ lab7:
                             End If
                         End If
                         If fil(x_G, y_G) = 68 Or fil(x_G, y_G) = 69 Or fil(x_G, y_G) = 75 Then
-                            If mono(x_G - 1, y_G - 1) = 1 Then
+                            If mono(x_G - 1, y_G - 1) = black Then
                                 v(1) = -1
                                 v(2) = -1
                                 vec = 2
-                            ElseIf mono(x_G - 1, y_G + 1) = 1 Then
+                            ElseIf mono(x_G - 1, y_G + 1) = black Then
                                 v(1) = -1
                                 v(2) = 1
                                 vec = 4
@@ -868,11 +868,11 @@ lab7:
                             End If
                         End If
                         If fil(x_G, y_G) = 70 Or fil(x_G, y_G) = 71 Or fil(x_G, y_G) = 78 Then
-                            If mono(x_G, y_G - 1) = 1 Then
+                            If mono(x_G, y_G - 1) = black Then
                                 v(1) = 0
                                 v(2) = -1
                                 vec = 1
-                            ElseIf mono(x_G - 1, y_G + 1) = 1 Then
+                            ElseIf mono(x_G - 1, y_G + 1) = black Then
                                 v(1) = -1
                                 v(2) = 1
                                 vec = 4
@@ -883,11 +883,11 @@ lab7:
                             End If
                         End If
                         If fil(x_G, y_G) = 72 Or fil(x_G, y_G) = 73 Or fil(x_G, y_G) = 81 Then
-                            If mono(x_G - 1, y_G) = 1 Then
+                            If mono(x_G - 1, y_G) = black Then
                                 v(1) = -1
                                 v(2) = 0
                                 vec = 3
-                            ElseIf mono(x_G + 1, y_G + 1) = 1 Then
+                            ElseIf mono(x_G + 1, y_G + 1) = black Then
                                 v(1) = 1
                                 v(2) = 1
                                 vec = 6
@@ -975,19 +975,19 @@ lab2:               '反時計回りで黒点を検出
                     b = b + 1
                     x_G = x_G + v(1)
                     y_G = y_G + v(2)
-                    mono(x_G, y_G) = 0
+                    mono(x_G, y_G) = white
                     ' When the previous trace ended on a junction at its first step, that junction
                     ' pixel was left cleared and saved in (x1, y1) or (x2, y2). It is set black
                     ' once the current trace is two steps out, so the current trace could not pick
                     ' it as its first direction.
                     If a = 2 Then
                         If c = 1 Then
-                            mono(x1, y1) = 1
+                            mono(x1, y1) = black
                             c = 0
                             TextBox1.Text = TextBox1.Text + "a" + CStr(x1) + CStr(y1)
                         End If
                         If d = 1 Then
-                            mono(x2, y2) = 1
+                            mono(x2, y2) = black
                             d = 0
                         End If
                     End If
@@ -1009,7 +1009,7 @@ lab2:               '反時計回りで黒点を検出
                                                     If fil(x_G, y_G) <> 55 Then
                                                         If fil(x_G, y_G) <> 57 Then
                                                             If fil(x_G, y_G) <> 83 Then
-                                                                If fil(x_G, y_G) <> 85 Then mono(x_G, y_G) = 1 : GoTo lab3
+                                                                If fil(x_G, y_G) <> 85 Then mono(x_G, y_G) = black : GoTo lab3
                                                             End If
                                                         End If
                                                     End If
@@ -1030,7 +1030,7 @@ lab2:               '反時計回りで黒点を検出
                                                     If fil(x_G, y_G) <> 58 Then
                                                         If fil(x_G, y_G) <> 63 Then
                                                             If fil(x_G, y_G) <> 79 Then
-                                                                If fil(x_G, y_G) <> 82 Then mono(x_G, y_G) = 1 : GoTo lab3
+                                                                If fil(x_G, y_G) <> 82 Then mono(x_G, y_G) = black : GoTo lab3
                                                             End If
                                                         End If
                                                     End If
@@ -1051,7 +1051,7 @@ lab2:               '反時計回りで黒点を検出
                                                     If fil(x_G, y_G) <> 64 Then
                                                         If fil(x_G, y_G) <> 65 Then
                                                             If fil(x_G, y_G) <> 74 Then
-                                                                If fil(x_G, y_G) <> 76 Then mono(x_G, y_G) = 1 : GoTo lab3
+                                                                If fil(x_G, y_G) <> 76 Then mono(x_G, y_G) = black : GoTo lab3
                                                             End If
                                                         End If
                                                     End If
@@ -1072,7 +1072,7 @@ lab2:               '反時計回りで黒点を検出
                                                     If fil(x_G, y_G) <> 59 Then
                                                         If fil(x_G, y_G) <> 62 Then
                                                             If fil(x_G, y_G) <> 80 Then
-                                                                If fil(x_G, y_G) <> 85 Then mono(x_G, y_G) = 1 : GoTo lab3
+                                                                If fil(x_G, y_G) <> 85 Then mono(x_G, y_G) = black : GoTo lab3
                                                             End If
                                                         End If
                                                     End If
@@ -1093,7 +1093,7 @@ lab2:               '反時計回りで黒点を検出
                                                     If fil(x_G, y_G) <> 54 Then
                                                         If fil(x_G, y_G) <> 56 Then
                                                             If fil(x_G, y_G) <> 77 Then
-                                                                If fil(x_G, y_G) <> 79 Then mono(x_G, y_G) = 1 : GoTo lab3
+                                                                If fil(x_G, y_G) <> 79 Then mono(x_G, y_G) = black : GoTo lab3
                                                             End If
                                                         End If
                                                     End If
@@ -1114,7 +1114,7 @@ lab2:               '反時計回りで黒点を検出
                                                     If fil(x_G, y_G) <> 61 Then
                                                         If fil(x_G, y_G) <> 64 Then
                                                             If fil(x_G, y_G) <> 74 Then
-                                                                If fil(x_G, y_G) <> 83 Then mono(x_G, y_G) = 1 : GoTo lab3
+                                                                If fil(x_G, y_G) <> 83 Then mono(x_G, y_G) = black : GoTo lab3
                                                             End If
                                                         End If
                                                     End If
@@ -1136,7 +1136,7 @@ lab2:               '反時計回りで黒点を検出
                                                     If fil(x_G, y_G) <> 62 Then
                                                         If fil(x_G, y_G) <> 63 Then
                                                             If fil(x_G, y_G) <> 80 Then
-                                                                If fil(x_G, y_G) <> 82 Then mono(x_G, y_G) = 1 : GoTo lab3
+                                                                If fil(x_G, y_G) <> 82 Then mono(x_G, y_G) = black : GoTo lab3
                                                             End If
                                                         End If
                                                     End If
@@ -1157,7 +1157,7 @@ lab2:               '反時計回りで黒点を検出
                                                     If fil(x_G, y_G) <> 60 Then
                                                         If fil(x_G, y_G) <> 65 Then
                                                             If fil(x_G, y_G) <> 76 Then
-                                                                If fil(x_G, y_G) <> 77 Then mono(x_G, y_G) = 1 : GoTo lab3
+                                                                If fil(x_G, y_G) <> 77 Then mono(x_G, y_G) = black : GoTo lab3
                                                             End If
                                                         End If
                                                     End If
@@ -1175,42 +1175,42 @@ lab2:               '反時計回りで黒点を検出
                         ' normally only the bend's other neighbor is left.
                         b = 0
                         '反時計回りの次の点を探す
-                        If mono(x_G + 1, y_G - 1) = 1 Then
+                        If mono(x_G + 1, y_G - 1) = black Then
                             v(1) = 1
                             v(2) = -1
                             vec = 8
                         End If
-                        If mono(x_G + 1, y_G) = 1 Then
+                        If mono(x_G + 1, y_G) = black Then
                             v(1) = 1
                             v(2) = 0
                             vec = 7
                         End If
-                        If mono(x_G + 1, y_G + 1) = 1 Then
+                        If mono(x_G + 1, y_G + 1) = black Then
                             v(1) = 1
                             v(2) = 1
                             vec = 6
                         End If
-                        If mono(x_G, y_G + 1) = 1 Then
+                        If mono(x_G, y_G + 1) = black Then
                             v(1) = 0
                             v(2) = 1
                             vec = 5
                         End If
-                        If mono(x_G - 1, y_G + 1) = 1 Then
+                        If mono(x_G - 1, y_G + 1) = black Then
                             v(1) = -1
                             v(2) = 1
                             vec = 4
                         End If
-                        If mono(x_G - 1, y_G) = 1 Then
+                        If mono(x_G - 1, y_G) = black Then
                             v(1) = -1
                             v(2) = 0
                             vec = 3
                         End If
-                        If mono(x_G - 1, y_G - 1) = 1 Then
+                        If mono(x_G - 1, y_G - 1) = black Then
                             v(1) = -1
                             v(2) = -1
                             vec = 2
                         End If
-                        If mono(x_G, y_G - 1) = 1 Then
+                        If mono(x_G, y_G - 1) = black Then
                             v(1) = 0
                             v(2) = -1
                             vec = 1
@@ -1219,7 +1219,7 @@ lab2:               '反時計回りで黒点を検出
                         ' again only after this bend has picked its exit. The bend therefore
                         ' cannot choose it, but later choices can see it. The junction and
                         ' endpoint exits clear it when the trace ends.
-                        If a = 1 Then mono(cross(i, 1), cross(i, 2)) = 1
+                        If a = 1 Then mono(cross(i, 1), cross(i, 2)) = black
                         _arc(arc - 1, point(arc - 1), 1) = x_G
                         _arc(arc - 1, point(arc - 1), 2) = y_G
                         ' The bend code is copied from carb into field 3 of the point, where
@@ -1251,7 +1251,7 @@ lab2:               '反時計回りで黒点を検出
                                 y2 = y_G
                             End If
                         Else
-                            mono(x_G, y_G) = 1
+                            mono(x_G, y_G) = black
                         End If
                         _bmp.SetPixel(x_G, y_G, Color.Blue)
                         judge = 1
@@ -1260,7 +1260,7 @@ lab2:               '反時計回りで黒点を検出
                                 If y_G = cross(k, 2) Then
                                     cross(k, 4) = cross(k, 4) - 1
                                     If cross(k, 4) = 0 Then
-                                        mono(x_G, y_G) = 0
+                                        mono(x_G, y_G) = white
                                     End If
                                 End If
                             End If
@@ -1270,7 +1270,7 @@ lab2:               '反時計回りで黒点を検出
                         point(arc - 1) = point(arc - 1) + 1
                         ' The start junction pixel is cleared whether or not it was set black
                         ' again during the walk.
-                        mono(cross(i, 1), cross(i, 2)) = 0
+                        mono(cross(i, 1), cross(i, 2)) = white
                         GoTo lab5
                     ElseIf hp2(x_G, y_G) = 1 Then
                         judge = 1
@@ -1279,7 +1279,7 @@ lab2:               '反時計回りで黒点を検出
                                 If y_G = term(k, 2) Then
                                     term(k, 4) = term(k, 4) - 1
                                     If term(k, 4) = 0 Then
-                                        mono(x_G, y_G) = 0
+                                        mono(x_G, y_G) = white
                                     End If
                                 End If
                             End If
@@ -1288,11 +1288,11 @@ lab2:               '反時計回りで黒点を検出
                         _arc(arc - 1, point(arc - 1), 2) = y_G
                         _arc(arc - 1, 1, 4) = 2
                         point(arc - 1) = point(arc - 1) + 1
-                        mono(cross(i, 1), cross(i, 2)) = 0
+                        mono(cross(i, 1), cross(i, 2)) = white
                         GoTo lab5
                     ElseIf hp2(x_G, y_G) = 5 Then
                         If fil(x_G, y_G) = 54 Or fil(x_G, y_G) = 52 Or fil(x_G, y_G) = 77 Then
-                            If mono(x_G - 1, y_G + 1) = 1 Then
+                            If mono(x_G - 1, y_G + 1) = black Then
                                 v(1) = -1
                                 v(2) = 1
                                 vec = 4
@@ -1302,7 +1302,7 @@ lab2:               '反時計回りで黒点を検出
                                 vec = 1
                             End If
                         ElseIf fil(x_G, y_G) = 50 Or fil(x_G, y_G) = 56 Or fil(x_G, y_G) = 79 Then
-                            If mono(x_G + 1, y_G + 1) = 1 Then
+                            If mono(x_G + 1, y_G + 1) = black Then
                                 v(1) = 1
                                 v(2) = 1
                                 vec = 6
@@ -1312,7 +1312,7 @@ lab2:               '反時計回りで黒点を検出
                                 vec = 1
                             End If
                         ElseIf fil(x_G, y_G) = 51 Or fil(x_G, y_G) = 57 Or fil(x_G, y_G) = 83 Then
-                            If mono(x_G - 1, y_G - 1) = 1 Then
+                            If mono(x_G - 1, y_G - 1) = black Then
                                 v(1) = -1
                                 v(2) = -1
                                 vec = 2
@@ -1322,7 +1322,7 @@ lab2:               '反時計回りで黒点を検出
                                 vec = 5
                             End If
                         ElseIf fil(x_G, y_G) = 53 Or fil(x_G, y_G) = 55 Or fil(x_G, y_G) = 85 Then
-                            If mono(x_G + 1, y_G - 1) = 1 Then
+                            If mono(x_G + 1, y_G - 1) = black Then
                                 v(1) = 1
                                 v(2) = -1
                                 vec = 8
@@ -1332,7 +1332,7 @@ lab2:               '反時計回りで黒点を検出
                                 vec = 5
                             End If
                         ElseIf fil(x_G, y_G) = 58 Or fil(x_G, y_G) = 63 Or fil(x_G, y_G) = 82 Then
-                            If mono(x_G + 1, y_G + 1) = 1 Then
+                            If mono(x_G + 1, y_G + 1) = black Then
                                 v(1) = 1
                                 v(2) = 1
                                 vec = 6
@@ -1342,7 +1342,7 @@ lab2:               '反時計回りで黒点を検出
                                 vec = 3
                             End If
                         ElseIf fil(x_G, y_G) = 59 Or fil(x_G, y_G) = 62 Or fil(x_G, y_G) = 80 Then
-                            If mono(x_G + 1, y_G - 1) = 1 Then
+                            If mono(x_G + 1, y_G - 1) = black Then
                                 v(1) = 1
                                 v(2) = -1
                                 vec = 8
@@ -1352,7 +1352,7 @@ lab2:               '反時計回りで黒点を検出
                                 vec = 3
                             End If
                         ElseIf fil(x_G, y_G) = 60 Or fil(x_G, y_G) = 65 Or fil(x_G, y_G) = 76 Then
-                            If mono(x_G - 1, y_G + 1) = 1 Then
+                            If mono(x_G - 1, y_G + 1) = black Then
                                 v(1) = -1
                                 v(2) = 1
                                 vec = 4
@@ -1362,7 +1362,7 @@ lab2:               '反時計回りで黒点を検出
                                 vec = 7
                             End If
                         ElseIf fil(x_G, y_G) = 61 Or fil(x_G, y_G) = 64 Or fil(x_G, y_G) = 74 Then
-                            If mono(x_G - 1, y_G - 1) = 1 Then
+                            If mono(x_G - 1, y_G - 1) = black Then
                                 v(1) = -1
                                 v(2) = -1
                                 vec = 2
@@ -1393,7 +1393,7 @@ lab2:               '反時計回りで黒点を検出
                     x0 = term(i, 1)
                     y0 = term(i, 2)
                     b = 0
-                    mono(x_G, y_G) = 0
+                    mono(x_G, y_G) = white
                     _arc(arc, point(arc), 1) = x_G
                     _arc(arc, point(arc), 2) = y_G
                     _arc(arc, 1, 4) = 2
@@ -1401,42 +1401,42 @@ lab2:               '反時計回りで黒点を検出
                     point(arc) = point(arc) + 1
                     arc = arc + 1
                     _bmp.SetPixel(x_G, y_G, Color.Blue)
-                    If mono(x_G + 1, y_G - 1) = 1 Then
+                    If mono(x_G + 1, y_G - 1) = black Then
                         v(1) = 1
                         v(2) = -1
                         vec = 8
                     End If
-                    If mono(x_G + 1, y_G) = 1 Then
+                    If mono(x_G + 1, y_G) = black Then
                         v(1) = 1
                         v(2) = 0
                         vec = 7
                     End If
-                    If mono(x_G + 1, y_G + 1) = 1 Then
+                    If mono(x_G + 1, y_G + 1) = black Then
                         v(1) = 1
                         v(2) = 1
                         vec = 6
                     End If
-                    If mono(x_G, y_G + 1) = 1 Then
+                    If mono(x_G, y_G + 1) = black Then
                         v(1) = 0
                         v(2) = 1
                         vec = 5
                     End If
-                    If mono(x_G - 1, y_G + 1) = 1 Then
+                    If mono(x_G - 1, y_G + 1) = black Then
                         v(1) = -1
                         v(2) = 1
                         vec = 4
                     End If
-                    If mono(x_G - 1, y_G) = 1 Then
+                    If mono(x_G - 1, y_G) = black Then
                         v(1) = -1
                         v(2) = 0
                         vec = 3
                     End If
-                    If mono(x_G - 1, y_G - 1) = 1 Then
+                    If mono(x_G - 1, y_G - 1) = black Then
                         v(1) = -1
                         v(2) = -1
                         vec = 2
                     End If
-                    If mono(x_G, y_G - 1) = 1 Then
+                    If mono(x_G, y_G - 1) = black Then
                         v(1) = 0
                         v(2) = -1
                         vec = 1
@@ -1444,48 +1444,48 @@ lab2:               '反時計回りで黒点を検出
 lab6:               b = b + 1
                     x_G = x_G + v(1)
                     y_G = y_G + v(2)
-                    mono(x_G, y_G) = 0
+                    mono(x_G, y_G) = white
                     _bmp.SetPixel(x_G, y_G, Color.Blue)
                     If hp2(x_G, y_G) = 2 Then
                         x0 = x_G
                         y0 = y_G
                         b = 0
-                        If mono(x_G + 1, y_G - 1) = 1 Then
+                        If mono(x_G + 1, y_G - 1) = black Then
                             v(1) = 1
                             v(2) = -1
                             vec = 8
                         End If
-                        If mono(x_G + 1, y_G) = 1 Then
+                        If mono(x_G + 1, y_G) = black Then
                             v(1) = 1
                             v(2) = 0
                             vec = 7
                         End If
-                        If mono(x_G + 1, y_G + 1) = 1 Then
+                        If mono(x_G + 1, y_G + 1) = black Then
                             v(1) = 1
                             v(2) = 1
                             vec = 6
                         End If
-                        If mono(x_G, y_G + 1) = 1 Then
+                        If mono(x_G, y_G + 1) = black Then
                             v(1) = 0
                             v(2) = 1
                             vec = 5
                         End If
-                        If mono(x_G - 1, y_G + 1) = 1 Then
+                        If mono(x_G - 1, y_G + 1) = black Then
                             v(1) = -1
                             v(2) = 1
                             vec = 4
                         End If
-                        If mono(x_G - 1, y_G) = 1 Then
+                        If mono(x_G - 1, y_G) = black Then
                             v(1) = -1
                             v(2) = 0
                             vec = 3
                         End If
-                        If mono(x_G - 1, y_G - 1) = 1 Then
+                        If mono(x_G - 1, y_G - 1) = black Then
                             v(1) = -1
                             v(2) = -1
                             vec = 2
                         End If
-                        If mono(x_G, y_G - 1) = 1 Then
+                        If mono(x_G, y_G - 1) = black Then
                             v(1) = 0
                             v(2) = -1
                             vec = 1
@@ -1526,47 +1526,47 @@ lab6:               b = b + 1
             ' is lower left, down, lower right or right, in that order.
             For j = 0 To _bmp.Height - 1
                 For i = 0 To _bmp.Width - 1
-                    If mono(i, j) = 1 Then
+                    If mono(i, j) = black Then
                         x_G = i
                         y_G = j
                         a = 0
                         b = 0
-                        mono(x_G, y_G) = 0
+                        mono(x_G, y_G) = white
                         _arc(arc, point(arc), 1) = x_G
                         _arc(arc, point(arc), 2) = y_G
                         ListBox4.Items.Add(arc)
                         point(arc) = point(arc) + 1
                         arc = arc + 1
                         _bmp.SetPixel(x_G, y_G, Color.Blue)
-                        If mono(x_G, y_G - 1) = 1 Then
+                        If mono(x_G, y_G - 1) = black Then
                             v(1) = 0
                             v(2) = -1
                             vec = 1
-                        ElseIf mono(x_G - 1, y_G - 1) = 1 Then
+                        ElseIf mono(x_G - 1, y_G - 1) = black Then
                             v(1) = -1
                             v(2) = -1
                             vec = 2
-                        ElseIf mono(x_G - 1, y_G) = 1 Then
+                        ElseIf mono(x_G - 1, y_G) = black Then
                             v(1) = -1
                             v(2) = 0
                             vec = 3
-                        ElseIf mono(x_G - 1, y_G + 1) = 1 Then
+                        ElseIf mono(x_G - 1, y_G + 1) = black Then
                             v(1) = -1
                             v(2) = 1
                             vec = 4
-                        ElseIf mono(x_G, y_G + 1) = 1 Then
+                        ElseIf mono(x_G, y_G + 1) = black Then
                             v(1) = 0
                             v(2) = 1
                             vec = 5
-                        ElseIf mono(x_G + 1, y_G + 1) = 1 Then
+                        ElseIf mono(x_G + 1, y_G + 1) = black Then
                             v(1) = 1
                             v(2) = 1
                             vec = 6
-                        ElseIf mono(x_G + 1, y_G) = 1 Then
+                        ElseIf mono(x_G + 1, y_G) = black Then
                             v(1) = 1
                             v(2) = 0
                             vec = 7
-                        ElseIf mono(x_G + 1, y_G - 1) = 1 Then
+                        ElseIf mono(x_G + 1, y_G - 1) = black Then
                             v(1) = 1
                             v(2) = -1
                             vec = 8
@@ -1577,55 +1577,55 @@ lab10:                  b = b + 1
                         x_G = x_G + v(1)
                         y_G = y_G + v(2)
                         a = a + 1
-                        mono(x_G, y_G) = 0
+                        mono(x_G, y_G) = white
                         _bmp.SetPixel(x_G, y_G, Color.Blue)
                         If hp2(x_G, y_G) = 2 Then
                             x0 = x_G
                             y0 = y_G
                             b = 0
-                            If mono(x_G + 1, y_G - 1) = 1 Then
+                            If mono(x_G + 1, y_G - 1) = black Then
                                 v(1) = 1
                                 v(2) = -1
                                 vec = 8
                             End If
-                            If mono(x_G + 1, y_G) = 1 Then
+                            If mono(x_G + 1, y_G) = black Then
                                 v(1) = 1
                                 v(2) = 0
                                 vec = 7
                             End If
-                            If mono(x_G + 1, y_G + 1) = 1 Then
+                            If mono(x_G + 1, y_G + 1) = black Then
                                 v(1) = 1
                                 v(2) = 1
                                 vec = 6
                             End If
-                            If mono(x_G, y_G + 1) = 1 Then
+                            If mono(x_G, y_G + 1) = black Then
                                 v(1) = 0
                                 v(2) = 1
                                 vec = 5
                             End If
-                            If mono(x_G - 1, y_G + 1) = 1 Then
+                            If mono(x_G - 1, y_G + 1) = black Then
                                 v(1) = -1
                                 v(2) = 1
                                 vec = 4
                             End If
-                            If mono(x_G - 1, y_G) = 1 Then
+                            If mono(x_G - 1, y_G) = black Then
                                 v(1) = -1
                                 v(2) = 0
                                 vec = 3
                             End If
-                            If mono(x_G - 1, y_G - 1) = 1 Then
+                            If mono(x_G - 1, y_G - 1) = black Then
                                 v(1) = -1
                                 v(2) = -1
                                 vec = 2
                             End If
-                            If mono(x_G, y_G - 1) = 1 Then
+                            If mono(x_G, y_G - 1) = black Then
                                 v(1) = 0
                                 v(2) = -1
                                 vec = 1
                             End If
                             ' The start pixel is set black again after the first bend, so the walk
                             ' can return to it. The curve closes when a bend step lands on (i, j).
-                            If a = 1 Then mono(i, j) = 1
+                            If a = 1 Then mono(i, j) = black
                             _arc(arc - 1, point(arc - 1), 1) = x_G
                             _arc(arc - 1, point(arc - 1), 2) = y_G
                             For k = 1 To ca - 1
