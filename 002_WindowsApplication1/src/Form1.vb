@@ -2330,7 +2330,7 @@ lab6:       For j = 1 To are_n(i) - 2
         '青
         Dim pen2 As New System.Drawing.Pen(System.Drawing.Color.Blue, 1)
         '白
-        Dim white As New Pen(Color.White, 5)
+        Dim whitePen As New Pen(Color.White, 5)
         For j = 1 To are_n(ListBox1.SelectedIndex + 1) - 1
             For i = 1 To point(area(ListBox1.SelectedIndex + 1, j, 0)) - 2
                 g.DrawLine(ペン, _arc(area(ListBox1.SelectedIndex + 1, j, 0), i, 1), _arc(area(ListBox1.SelectedIndex + 1, j, 0), i, 2), _arc(area(ListBox1.SelectedIndex + 1, j, 0), i + 1, 1), _arc(area(ListBox1.SelectedIndex + 1, j, 0), i + 1, 2))
@@ -2338,7 +2338,7 @@ lab6:       For j = 1 To are_n(i) - 2
         Next j
         For j = 1 To are_n(sel) - 1
             For i = 1 To point(area(sel, j, 0)) - 2
-                g.DrawLine(white, _arc(area(sel, j, 0), i, 1), _arc(area(sel, j, 0), i, 2), _arc(area(sel, j, 0), i + 1, 1), _arc(area(sel, j, 0), i + 1, 2))
+                g.DrawLine(whitePen, _arc(area(sel, j, 0), i, 1), _arc(area(sel, j, 0), i, 2), _arc(area(sel, j, 0), i + 1, 1), _arc(area(sel, j, 0), i + 1, 2))
             Next i
         Next j
         For j = 1 To are_n(sel) - 1
@@ -2355,7 +2355,7 @@ lab6:       For j = 1 To are_n(i) - 2
         g.Dispose()
         ペン.Dispose()
         pen2.Dispose()
-        white.Dispose()
+        whitePen.Dispose()
         sel = ListBox1.SelectedIndex + 1
     End Sub
     ''' <summary>
